@@ -172,9 +172,6 @@ Partial Public Class FormSync
         Public Property SLK As String
         Public Property SLRK As String
         Public Property PURK As String
-        Public Property JISK As String
-        Public Property JREK As String
-        Public Property CLK As String
     End Class
 
 End Class

@@ -5,7 +5,6 @@ Imports System.ComponentModel
 Imports System.Net
 Partial Public Class FormSync
     Inherits System.Windows.Forms.Form
-    Private bgw As New BackgroundWorker
     ''' <summary>
     ''' Selectedyear is "" when omitted. The mode and year are only stored here, and nothing else in
     ''' this constructor uses them.

@@ -6,7 +6,7 @@ Imports System.IO.Compression
 Partial Public Class FormSync
     Inherits System.Windows.Forms.Form
 
-    Private WithEvents bgw As System.ComponentModel.BackgroundWorker
+    Private WithEvents bgw As New System.ComponentModel.BackgroundWorker
 
     ''' <summary>
     ''' Both branches add one, and the value passed to ReportProgress is ignored, so every

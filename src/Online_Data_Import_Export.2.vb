@@ -8,7 +8,7 @@ Imports System.Text
 Partial Public Class Online_Data_Import_Export
     Inherits Form
 
-    Private Sub Btn_Generate_Click(sender As Object, e As EventArgs)
+    Private Sub Btn_Generate_Click(sender As Object, e As EventArgs) Handles Btn_Generate.Click
 
         'GRID ALREADY FILLED WITH DATA-ONLY SELECTING CHECKBOX AND IMPORTING 
         Dim asd = "Export Data To Evraro..?" & vbCrLf

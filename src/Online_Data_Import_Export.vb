@@ -4,7 +4,7 @@ Partial Public Class Online_Data_Import_Export
     Friend WithEvents TxtDbId As System.Windows.Forms.TextBox
 
     Dim dbid As Integer
-    Private Sub TxtDbId_Leave(sender As Object, e As EventArgs)
+    Private Sub TxtDbId_Leave(sender As Object, e As EventArgs) Handles TxtDbId.Leave
         ' CInt throws on empty, non-numeric or out-of-range text, and rounds decimals.
         dbid = CInt(TxtDbId.Text)
     End Sub
