@@ -112,10 +112,10 @@ Module Main_Module
 
         Dim fromDATEresult As Date
         Dim toDateresult As Date
-        ' The range always starts on 1 April of the parsed year and ends on 31 March of the next.
-        ' "15/06/2023 10:00" gives "01/04/2023" to "31/03/2024".
-        fromDATEresult = New Date(fromDate.Year, 4, 1)
-        toDateresult = New Date(fromDate.Year + 1, 3, 31)
+        ' The range runs from 1 April of the financial year's first year to 31 March of the next.
+        ' "15/06/2023 10:00" and "10/02/2024" give "01/04/2023" to "31/03/2024".
+        fromDATEresult = New Date(CInt(Left(financial_year, 4)), 4, 1)
+        toDateresult = New Date(CInt(Left(financial_year, 4)) + 1, 3, 31)
 
 
         Return Tuple.Create(Of String, String)(
@@ -138,8 +138,8 @@ Module Main_Module
 
         Dim fromDATEresult As Date
         Dim toDateresult As Date
-        fromDATEresult = New Date(fromDate.Year, 4, 1)
-        toDateresult = New Date(fromDate.Year + 1, 3, 31)
+        fromDATEresult = New Date(CInt(Left(financial_year, 4)), 4, 1)
+        toDateresult = New Date(CInt(Left(financial_year, 4)) + 1, 3, 31)
 
 
         ' Same range as GetFinancialDatesLocal but written month first. "15/06/2023" gives
