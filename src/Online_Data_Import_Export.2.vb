@@ -603,7 +603,7 @@ Partial Public Class Online_Data_Import_Export
                         MsgBox("SomeThing Went Wrong In Bill No." & getOrderno)
                     Else
                         'If save then update status to exported
-                        Dim request As HttpWebRequest = WebRequest.Create("https://apps.service.example/applogin/setStatusAsExported.php")
+                        Dim request As HttpWebRequest = WebRequest.Create(If(ConfigurationManager.AppSettings("SetStatusUrl"), "https://apps.service.example/applogin/setStatusAsExported.php"))
                         request.Method = "POST"
                         request.ContentType = "application/x-www-form-urlencoded"
 
@@ -950,7 +950,7 @@ Partial Public Class Online_Data_Import_Export
                         Next
                         tran.Commit()
 
-                        Dim request As HttpWebRequest = WebRequest.Create("https://apps.service.example/applogin/setStatusAsExported.php")
+                        Dim request As HttpWebRequest = WebRequest.Create(If(ConfigurationManager.AppSettings("SetStatusUrl"), "https://apps.service.example/applogin/setStatusAsExported.php"))
                         request.Method = "POST"
                         request.ContentType = "application/x-www-form-urlencoded"
 
