@@ -14,7 +14,9 @@ Partial Public Class FormSync
     ''' here, such as a failed file write, ends the whole method and the worker hands it to
     ''' RunWorkerCompleted. The later sections, the zip and the upload are then all skipped.
     ''' </summary>
-    Private Sub bgw_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub bgw_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bgw.DoWork
+        ' Settings' "Load Evraro Views" marker asks for the program's own views first.
+        If File.Exists(Application.StartupPath & "/LoadViewsFromEvraro.set") Then CreateViews()
 
         ' Every call in this method passes 5, so the ProgressChanged handler gets the same
         ' percentage each time rather than a running total.

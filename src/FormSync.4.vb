@@ -9,11 +9,29 @@ Partial Public Class FormSync
     Private WithEvents bgw As New System.ComponentModel.BackgroundWorker
 
     ''' <summary>
+    ''' Sets the current and last financial years and the report end date, picks the year in the
+    ''' combo (whose handler sets the folder and labels) and, in AutoSync mode, starts the sync.
+    ''' </summary>
+    Private Sub FormSync_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ccc_from_year = GetFinancialYear(Format(Now, "dd/MM/yyyy")).Substring(0, 4)
+        ccc_last_year = GetFinancialYear(Format(Now.AddYears(-1), "dd/MM/yyyy")).Substring(0, 4)
+        EndReportDate = GetFinancialDates(Format(Now, "dd/MM/yyyy")).Item2
+        txt_client_Id.Text = EvraroId
+        bgw.WorkerReportsProgress = True
+        cmb_final_year.SelectedItem = If(SlYear = "", "Recent", "Last")
+        If AutoSync Then bgw.RunWorkerAsync()
+    End Sub
+
+    Private Sub Btn_Sync_Click(sender As Object, e As EventArgs) Handles Btn_Sync.Click
+        If Not bgw.IsBusy Then bgw.RunWorkerAsync()
+    End Sub
+
+    ''' <summary>
     ''' Both branches add one, and the value passed to ReportProgress is ignored, so every
     ''' ReportProgress call moves the bar one step. Setting Value past the bar's Maximum throws
     ''' ArgumentOutOfRangeException.
     ''' </summary>
-    Private Sub bgw_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs)
+    Private Sub bgw_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles bgw.ProgressChanged
         If ProgressBar1.Value = 0 Then
             ProgressBar1.Value += 1
         Else
@@ -21,7 +39,7 @@ Partial Public Class FormSync
         End If
     End Sub
 
-    Private Sub bgw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub bgw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgw.RunWorkerCompleted
         Lbl_Progress.Text = "Data Sync Sucessfully.."
         FrmAssist.NotifyIcon1.BalloonTipText = "App/Server Assist.."
         FrmAssist.NotifyIcon1.Text = "Online Server Assist.." + vbNewLine + "Data Updated Sucessfully.."

@@ -28,7 +28,7 @@ Public Class WebTests
         deserializedAssistDetails = New AssistHelp With {.mono = "9825000001"}
         ccc_from_year = "2025"
         ccc_last_year = "2024"
-        Dim before = Directory.GetDirectories(Uploads).Length
+        Dim before = Directory.GetDirectories(SyncTests.Uploads).Length
         Using sync As New FormSync(False, "1")
             sync.cmb_final_year.SelectedItem = "Last"
             Dim upload = GetType(FormSync).GetMethod("Uploadstart", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
@@ -37,19 +37,12 @@ Public Class WebTests
                 Application.DoEvents()
             Loop
         End Using
-        Assert.Equal(before + 1, Directory.GetDirectories(Uploads).Length)
-        Dim received = Directory.GetDirectories(Uploads).OrderBy(Function(d) d).Last()
+        Assert.Equal(before + 1, Directory.GetDirectories(SyncTests.Uploads).Length)
+        Dim received = Directory.GetDirectories(SyncTests.Uploads).OrderBy(Function(d) d).Last()
         Assert.Equal(zip, File.ReadAllBytes(Path.Combine(received, "blob.zip")))
         Dim fields = Newtonsoft.Json.Linq.JObject.Parse(File.ReadAllText(Path.Combine(received, "fields.json")))
         Assert.Equal("2425", fields("year").ToString())
         Assert.Equal("LAST_YEAR", fields("FILE_NAME").ToString())
         Assert.Equal("101", fields("file").ToString())
     End Sub
-
-    ''' <summary>The folder where tests/run has the web stand-in save the uploads.</summary>
-    Private Shared ReadOnly Property Uploads As String
-        Get
-            Return Environment.GetEnvironmentVariable("WEB_UPLOADS")
-        End Get
-    End Property
 End Class
