@@ -1,0 +1,59 @@
+-- Part of the SQL Server stand-in: the Evraro host database in its plainest working form, for
+-- PostgreSQL (load it into the database evraro). The functions and the operator give the T-SQL
+-- forms that Translate.vb does not rewrite; the tables and views are the ones Assist.exe's SQL reads
+-- or writes, with sample rows of two companies of one financial year.
+CREATE OPERATOR + (LEFTARG = text, RIGHTARG = text, FUNCTION = textcat);
+CREATE FUNCTION year(d timestamp) RETURNS int AS $$ SELECT extract(year FROM d)::int $$ LANGUAGE sql IMMUTABLE;
+CREATE FUNCTION month(d timestamp) RETURNS int AS $$ SELECT extract(month FROM d)::int $$ LANGUAGE sql IMMUTABLE;
+CREATE FUNCTION datename_month(d timestamp) RETURNS text AS $$ SELECT trim(to_char(d, 'Month')) $$ LANGUAGE sql IMMUTABLE;
+CREATE FUNCTION datediff_day(a timestamp, b timestamp) RETURNS int AS $$ SELECT (b::date - a::date) $$ LANGUAGE sql IMMUTABLE;
+CREATE FUNCTION isnumeric(v text) RETURNS int AS $$ SELECT CASE WHEN trim(v) ~ '^[+-]?[0-9]+(\.[0-9]+)?$' THEN 1 ELSE 0 END $$ LANGUAGE sql IMMUTABLE;
+CREATE FUNCTION isint(v text) RETURNS int AS $$ SELECT CASE WHEN trim(v) ~ '^[+-]?[0-9]+$' THEN 1 ELSE 0 END $$ LANGUAGE sql IMMUTABLE;
+
+CREATE TABLE J_COMPANY (CO_PATH varchar(10) PRIMARY KEY, CO_CODE int, CO_NAME varchar(100), CO_SHORT varchar(20),
+  FROM_YEAR_INT int, FROM_DATE date, TO_DATE date, GST_NO varchar(20), STATE_CODE varchar(2));
+CREATE TABLE MST_AC_MAST (CO_PATH varchar(10), AC_CODE int, AC_NAME varchar(100), GRAC_CODE int, ST_CODE int, BR_CODE int,
+  ADD_1 varchar(100), ADD_2 varchar(100), MOBILE varchar(20), NW_GST_NO varchar(20), STATE_CODE varchar(2), MN_UND varchar(1),
+  MN_CODE int, AC_ID varchar(20), PRIMARY KEY (CO_PATH, AC_CODE));
+CREATE TABLE MST_TR_PORT (CO_PATH varchar(10), TRNS_CODE int, TRNS_NAME varchar(100), PRIMARY KEY (CO_PATH, TRNS_CODE));
+CREATE TABLE MST_IT_MAST (CO_PATH varchar(10), ITEM_CODE int, ITEM_NAME varchar(100), GRIT_CODE int, HSN_CODE varchar(10),
+  CHR_CODE int, PU_RATE numeric(18,2), OP_QTY numeric(18,3), OP_PCS int, PRIMARY KEY (CO_PATH, ITEM_CODE));
+
+CREATE TABLE I_SL_CHALLAN (CO_PATH varchar(10), ENT_NO int, TR_CODE int, SRAL_NO int, NCBILL_NO varchar(20), BILL_DATE date,
+  NCCHLN_NO varchar(20), CHLN_DATE date, ORD_NO varchar(20), ORD_DATE date, LOT_NO varchar(20), DL_CODE int, AC_CODE int,
+  BR_CODE int, TRNS_CODE int, ST_CODE int, TY_CODE int, HASTE varchar(50), TO_PCS int, TO_QTY numeric(18,3),
+  TO_QTY1 numeric(18,3), TO_KGS numeric(18,3), SUB_TOT numeric(18,2), NET_TOT numeric(18,2), ROUND_OFF numeric(18,2),
+  LR_NO varchar(20), LR_DATE date, WEIGHT numeric(18,3), FREIGHT numeric(18,2), DUE_DAYS int, DUE_DATE date,
+  STATUS varchar(10), REMARK_1 varchar(100), REMARK_2 varchar(100),
+  PER_1 numeric(18,2), AMT_1 numeric(18,2), PER_2 numeric(18,2), AMT_2 numeric(18,2), PER_3 numeric(18,2), AMT_3 numeric(18,2),
+  PER_4 numeric(18,2), AMT_4 numeric(18,2), PER_5 numeric(18,2), AMT_5 numeric(18,2), PER_6 numeric(18,2), AMT_6 numeric(18,2),
+  AL_HEAD1 varchar(50), AL_HEAD2 varchar(50), SGC varchar(1), SEND_ENTNO int, T_ADD numeric(18,2), T_LESS numeric(18,2),
+  PM_1 varchar(1), PM_2 varchar(1), PM_3 varchar(1), PM_4 varchar(1), PM_5 varchar(1), PM_6 varchar(1),
+  CHLN_NO int, CCHLN_NO varchar(20), PRIMARY KEY (CO_PATH, ENT_NO));
+CREATE TABLE I_SL_CH_IT (CO_PATH varchar(10), TR_TYPE varchar(2), ENT_NO int, SR_NO int, AUTO_NO int, TR_CODE int,
+  SGC varchar(1), NCCHLN_NO varchar(20), BILL_DATE date, ITEM_CODE int NOT NULL, IT_DISC1 varchar(50), IT_DISC2 varchar(50),
+  IT_DISC3 varchar(50), IT_DISC4 varchar(50), IT_DISC5 varchar(50), IT_FLD int, IT_CUT numeric(18,2), IT_PCS int,
+  IT_QTY numeric(18,3), IT_QTY1 numeric(18,3), IT_KGS numeric(18,3), IT_MRP numeric(18,2), IT_RATE numeric(18,2),
+  IT_AMOUNT numeric(18,2), UNIT_CODE int, DISC_PER1 numeric(18,2), DISC_AMT1 numeric(18,2), DISC_PER2 numeric(18,2),
+  DISC_AMT2 numeric(18,2), DISC_PER3 numeric(18,2), DISC_AMT3 numeric(18,2), VAT_PER1 numeric(18,2), VAT_AMT1 numeric(18,2),
+  VAT_PER2 numeric(18,2), VAT_AMT2 numeric(18,2), IT_DISC6 varchar(50), XX_ENTNO int, XX_ENT_SRNO int, STOCK_CP varchar(1),
+  PRIMARY KEY (CO_PATH, ENT_NO, SR_NO));
+
+CREATE VIEW VW_MST_AC_MAST AS SELECT A.*, T.TRNS_NAME FROM MST_AC_MAST A LEFT JOIN MST_TR_PORT T ON A.CO_PATH = T.CO_PATH AND T.TRNS_CODE = 1;
+
+INSERT INTO J_COMPANY VALUES ('A25', 1, 'ANAND SYNTHETICS', 'ANAND', 2025, '2025-04-01', '2026-03-31', '24AAACT1234F1Z5', '24'),
+  ('B25', 2, 'ANAND FABRICS', 'ANANDF', 2025, '2025-04-01', '2026-03-31', '24AAACT1234F2Z4', '24');
+INSERT INTO MST_AC_MAST (CO_PATH, AC_CODE, AC_NAME, GRAC_CODE, ST_CODE, BR_CODE, ADD_1, MOBILE, NW_GST_NO, STATE_CODE, MN_UND, MN_CODE, AC_ID) VALUES
+  ('A25', 1, 'SALES BOOK', 1, 1, 0, '', '', '', '24', 'M', 1, 'B1'),
+  ('A25', 101, 'KRISHNA TRADERS', 2, 1, 201, 'RING ROAD, SURAT', '9825011111', '24AAKCK1111A1Z1', '24', 'M', 101, 'P101'),
+  ('A25', 102, 'MAHALAXMI SAREES', 2, 2, 201, 'MG ROAD, MUMBAI', '9820022222', '27AAMCM2222B1Z2', '27', 'M', 102, 'P102'),
+  ('A25', 201, 'RAMESH BROKER', 3, 1, 0, 'SURAT', '9825033333', '', '24', 'M', 201, 'B201'),
+  ('B25', 1, 'SALES BOOK', 1, 1, 0, '', '', '', '24', 'M', 1, 'B1'),
+  ('B25', 101, 'KRISHNA TRADERS', 2, 1, 0, 'RING ROAD, SURAT', '9825011111', '24AAKCK1111A1Z1', '24', 'M', 101, 'P101');
+INSERT INTO MST_TR_PORT VALUES ('A25', 1, 'VRL LOGISTICS'), ('A25', 2, 'PATEL ROADWAYS'), ('B25', 1, 'VRL LOGISTICS');
+INSERT INTO MST_IT_MAST VALUES ('A25', 11, 'DIESEL', 1, '2710', 1, 90.50, 1000, 0), ('A25', 12, 'RAYON 60 GSM', 2, '5408', 2, 45.00, 500, 20),
+  ('B25', 11, 'DIESEL', 1, '2710', 1, 90.50, 800, 0);
+INSERT INTO I_SL_CHALLAN (CO_PATH, ENT_NO, TR_CODE, NCCHLN_NO, CHLN_NO, CHLN_DATE, BILL_DATE, AC_CODE, TRNS_CODE, TO_QTY, SUB_TOT, NET_TOT, SGC, HASTE)
+  VALUES ('A25', 1, 101, '1', 1, '2025-05-02', '2025-05-02', 101, 1, 100, 9050, 9050, 'F', '9825000001');
+INSERT INTO I_SL_CH_IT (CO_PATH, TR_TYPE, ENT_NO, SR_NO, TR_CODE, ITEM_CODE, IT_QTY, IT_RATE, IT_AMOUNT, UNIT_CODE, STOCK_CP)
+  VALUES ('A25', 'SL', 1, 1, 101, 11, 100, 90.50, 9050, 2, 'P');

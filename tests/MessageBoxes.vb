@@ -1,0 +1,20 @@
+''' <summary>
+''' Runs code that may show message boxes, answers each one with its default button, and gives
+''' their texts, so that a test is not left waiting at a modal box.
+''' </summary>
+Friend Module MessageBoxes
+    Friend Function Answered(action As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Using timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick, Sub()
+                                       For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
+                                           texts.Add(String.Join(" ", box.Controls.Cast(Of Control)().Select(Function(c) c.Text).Append(box.Text)))
+                                           box.Close()
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+        Return texts
+    End Function
+End Module
