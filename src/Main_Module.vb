@@ -637,10 +637,10 @@ Module Main_Module
                 drDTL("REF_ORDNO") = P_Dgv("col_ref_ordno", i).Value
                 ' An empty order-number cell is stored as an empty string rather than left as
                 ' Nothing.
-                If P_Dgv("col_ref_Ordno", i).Value = Nothing Then
+                If P_Dgv("col_ref_ordno", i).Value = Nothing Then
                     drDTL("REF_ORDNO") = ""
                 Else
-                    drDTL("REF_ORDNO") = P_Dgv("col_ref_Ordno", i).Value
+                    drDTL("REF_ORDNO") = P_Dgv("col_ref_ordno", i).Value
                 End If
 
                 drDTL("IT_BALE") = Val(P_Dgv("col_it_bale", i).Value)

@@ -568,7 +568,7 @@ Partial Public Class Online_Data_Import_Export
                         Dgv1("col_rem6", u).Value = ""
                         Dgv1("Col_entno", u).Value = Nothing
                         Dgv1("Col_ent_srno", u).Value = Nothing
-                        Dgv1("Col_stk_cp", u).Value = ""
+                        Dgv1("col_stk_cp", u).Value = ""
                         If Co_State_Code = gstatecode Then
 
                             Dgv1("col_sgst_p", u).Value = a

@@ -8,8 +8,10 @@ Friend Module MessageBoxes
         Using timer As New Timer With {.Interval = 200}
             AddHandler timer.Tick, Sub()
                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
-                                           texts.Add(String.Join(" ", box.Controls.Cast(Of Control)().Select(Function(c) c.Text).Append(box.Text)))
-                                           box.Close()
+                                           Dim message = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                           texts.Add(If(message Is Nothing, box.Text, CStr(message.GetValue(box))))
+                                           Dim first = box.Controls.OfType(Of Button)().FirstOrDefault()
+                                           If first IsNot Nothing Then first.PerformClick() Else box.Close()
                                        Next
                                    End Sub
             timer.Start()

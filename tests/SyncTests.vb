@@ -36,6 +36,7 @@ Public Class SyncTests
         user = "sa"
         pass = "secret"
         deserializedAssistDetails = New AssistHelp With {.mono = "9825000001"}
+        mono = "9825000001"
     End Sub
 
     ''' <summary>Waits for the web stand-in to save one more upload, and gives its folder.</summary>

@@ -1,0 +1,78 @@
+''' <summary>
+''' Entry Data On Server And Export: the online entries listed from MariaDB and exported into the
+''' Evraro database through the SQL Server stand-in, with their status set through the web stand-in.
+''' </summary>
+Public Class ExportTests
+    Public Sub New()
+        SyncTests.SignIn("Textile", SqlTests.SqlStandIn)
+        ccc_from_year = GetFinancialYear(Format(Now, "dd/MM/yyyy")).Substring(0, 4)
+    End Sub
+
+    ''' <summary>Lists the type, checks the entries of the given numbers and exports them.</summary>
+    Private Shared Function Export(type As String, numberColumn As String, ParamArray numbers As String()) As List(Of String)
+        Using form As New Online_Data_Import_Export
+            form.Show()
+            form.ComboType.SelectedItem = type
+            form.combounit.SelectedItem = "Pcs"
+            form.combobook.SelectedIndex = form.combobook.FindStringExact("SALES BOOK")
+            For Each row As DataGridViewRow In form.DataGridView1.Rows
+                row.Cells("Select").Value = numbers.Contains(CStr(row.Cells(numberColumn).Value))
+            Next
+            Dim boxes = Answered(Sub() form.Btn_Generate.PerformClick())
+            Console.WriteLine(String.Join("|", boxes))
+            Return boxes
+        End Using
+    End Function
+
+    Private Shared Function Evraro(query As String) As DataRow()
+        Return QueryToDataTable(query).Rows.Cast(Of DataRow).ToArray()
+    End Function
+
+    Private Shared Function ImportStatus(table As String, number As String) As String
+        Using con = MySqlConnFactory.Create("127.0.0.1", 3306, "onlineassist", "assist", "assist")
+            con.Open()
+            Using command As New MySql.Data.MySqlClient.MySqlCommand("SELECT ImportStatus FROM " & table & " WHERE `Ord No` = @number", con)
+                command.Parameters.AddWithValue("@number", number)
+                Return CStr(command.ExecuteScalar())
+            End Using
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub SlipEntryIsExportedAsAChallanAndAnUncheckedOneIsNot()
+        Assert.Equal(2, Export("Slip Entry", "Slip No", "501").Count)
+        Dim challan = Evraro("SELECT ENT_NO, AC_CODE, TRNS_CODE, NET_TOT FROM I_SL_CHALLAN WHERE NCCHLN_NO = '501'").Single()
+        Assert.Equal(101, challan("AC_CODE"))
+        Assert.Equal(1, challan("TRNS_CODE"))
+        Assert.Equal(9050D, CDec(challan("NET_TOT")))
+        Assert.Equal(11, Evraro("SELECT ITEM_CODE FROM I_SL_CH_IT WHERE CO_PATH = 'A01' AND ENT_NO = " & challan("ENT_NO")).Single()("ITEM_CODE"))
+        Assert.Empty(Evraro("SELECT ENT_NO FROM I_SL_CHALLAN WHERE NCCHLN_NO = '502'"))
+    End Sub
+
+    <Fact>
+    Public Sub SalesAreExportedWithStateTaxesAndMarkedOnline()
+        Export("Sales", "Ord No", "601", "602")
+        Dim same = Evraro("SELECT ENT_NO, SGST_AMT, CGST_AMT, IGST_AMT FROM T_SALES WHERE NCBILL_NO = '601'").Single()
+        Dim other = Evraro("SELECT ENT_NO, SGST_AMT, CGST_AMT, IGST_AMT FROM T_SALES WHERE NCBILL_NO = '602'").Single()
+        Assert.Equal(2, Evraro("SELECT SR_NO FROM T_SL_ITEM WHERE CO_PATH = 'A01' AND ENT_NO = " & same("ENT_NO")).Length)
+        ' The ledger takes SGST (71) and CGST (74) within the company's state, IGST (77) outside it.
+        Dim taxAccounts = Function(sale As DataRow) Evraro("SELECT AC_CODE FROM T_TRANDATA WHERE TR_TYPE = 'SL' AND CR_AMOUNT > 0 AND AC_CODE > 1 AND ENT_NO = " & sale("ENT_NO")).Select(Function(r) CInt(r("AC_CODE"))).ToArray()
+        Assert.Equal({71, 74}, taxAccounts(same))
+        Assert.Equal({77}, taxAccounts(other))
+        Assert.True(CDec(same("SGST_AMT")) > 0 AndAlso CDec(same("SGST_AMT")) = CDec(same("CGST_AMT")) AndAlso CDec(same("IGST_AMT")) = 0)
+        Assert.True(CDec(other("IGST_AMT")) > 0 AndAlso CDec(other("SGST_AMT")) = 0)
+        Assert.Equal("Exported", ImportStatus("sales", "601"))
+        Assert.Equal("Exported", ImportStatus("sales", "602"))
+    End Sub
+
+    <Fact>
+    Public Sub SalesOrderIsExportedAndMarkedOnline()
+        Export("Sales Order", "Ord No", "701")
+        Dim order = Evraro("SELECT ENT_NO, AC_CODE, NET_TOT FROM I_SL_ORDER WHERE NCBILL_NO = '701'").Single()
+        Assert.Equal(101, order("AC_CODE"))
+        Dim items = Evraro("SELECT SR_NO, SGST_A, IGST_A FROM I_SL_ORD_IT WHERE CO_PATH = 'A01' AND ENT_NO = " & order("ENT_NO"))
+        Assert.Equal(1, items.Single()("SR_NO"))
+        Assert.Equal("Exported", ImportStatus("sales_order", "701"))
+        Assert.Equal("Pending", ImportStatus("sales_order", "702"))
+    End Sub
+End Class
