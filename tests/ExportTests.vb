@@ -18,9 +18,7 @@ Public Class ExportTests
             For Each row As DataGridViewRow In form.DataGridView1.Rows
                 row.Cells("Select").Value = numbers.Contains(CStr(row.Cells(numberColumn).Value))
             Next
-            Dim boxes = Answered(Sub() form.Btn_Generate.PerformClick())
-            Console.WriteLine(String.Join("|", boxes))
-            Return boxes
+            Return Answered(Sub() form.Btn_Generate.PerformClick())
         End Using
     End Function
 

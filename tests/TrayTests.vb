@@ -59,16 +59,17 @@ Public Class TrayTests
         File.WriteAllText(Path.Combine(Application.StartupPath, "EnableInterval.txt"), "30")
         allError = ""
         Try
-            Using tray As New FrmAssist
-                tray.Show()
-                Assert.Equal(13, tray.cms.Items.Count)
-                Assert.True(tray.MenuItem5.Checked)
-                Assert.Equal("Textile", [Type])
-                Assert.Contains("Problem To Upload In Type:- BLS", allError)
-                Assert.True(tray.Timer1.Enabled)
-                Assert.Equal(30 * 60 * 1000, tray.Timer1.Interval)
-                tray.NotifyIcon1.Visible = False
-            End Using
+            ' The tray form lives on, as it does for the whole run of the program.
+            Dim tray As New FrmAssist
+            tray.Show()
+            Assert.Equal(13, tray.cms.Items.Count)
+            Assert.True(tray.MenuItem5.Checked)
+            Assert.Equal("Textile", [Type])
+            Assert.Contains("Problem To Upload In Type:- BLS", allError)
+            Assert.True(tray.Timer1.Enabled)
+            Assert.Equal(30 * 60 * 1000, tray.Timer1.Interval)
+            tray.Timer1.Stop()
+            tray.NotifyIcon1.Visible = False
         Finally
             File.Delete(Path.Combine(data, "UserDetails.Json"))
             File.Delete(Path.Combine(data, "Assistant.Json"))

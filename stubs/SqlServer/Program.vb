@@ -207,13 +207,11 @@ Module Program
                 End If
                 index += 1
             Loop
-            If Environment.GetEnvironmentVariable("SQL_TRACE") IsNot Nothing Then Console.WriteLine(sql & " | " & String.Join(", ", values.Select(Function(v) v.Item1 & "=" & If(v.Item2, "NULL").ToString())))
             Return Batch(sql, values)
         End Function
 
         ''' <summary>Runs a batch on PostgreSQL and writes its results as TDS tokens.</summary>
         Private Function Batch(sql As String, values As List(Of (String, Object))) As Byte()
-            If Environment.GetEnvironmentVariable("SQL_TRACE") IsNot Nothing Then Console.WriteLine("BATCH " & sql)
             Dim w As New Tokens()
             Dim schemaOnly = Regex.IsMatch(sql, "SET\s+FMTONLY\s+ON", RegexOptions.IgnoreCase)
             Dim keyInfo = Regex.IsMatch(sql, "SET\s+NO_BROWSETABLE\s+ON", RegexOptions.IgnoreCase)
@@ -548,3 +546,4 @@ Module Program
         End Sub
     End Class
 End Module
+
