@@ -4,18 +4,22 @@
 Public Class SyncTests
 
     <Fact>
-    Public Sub ReportsWhoseSqlFailsGoToAllErrorAndTheRestIsUploaded()
-        SignIn("Textile", "127.0.0.1,1")
+    Public Sub TextileSyncWritesTheReportsAndUploadsThemAndAFailingReportGoesToAllError()
+        SignIn("Textile", SqlTests.SqlStandIn)
         Dim before = Directory.GetDirectories(Uploads).Length
         Using sync As New FormSync(True, "")
             sync.ShowDialog()
         End Using
         Dim folder = Path.Combine(Application.StartupPath, "ApplicationData", ccc_from_year, "Json")
-        Assert.Contains("Problem To Upload In Type:- BLS", allError)
-        Assert.Contains("Problem To Upload In Type:- COMPMST", allError)
-        Assert.False(File.Exists(Path.Combine(folder, "BLS.json")))
-        Assert.True(File.Exists(Path.Combine(folder, "TIME.json")))
+        Dim report = Function(name As String) Newtonsoft.Json.Linq.JArray.Parse(File.ReadAllText(Path.Combine(folder, name & ".json")))
+        Assert.Equal({"ANAND SYNTHETICS", "ANAND FABRICS"}, report("COMPMST").Select(Function(c) c("NAME").ToString()).ToArray())
+        Assert.Equal({"DIESEL", "RAYON 60 GSM"}, report("QUL").Select(Function(q) q("label").ToString()).Distinct().ToArray())
+        Assert.Contains("SUNDRY DEBTORS", report("SERIES").Select(Function(q) q("NM").ToString()))
+        Assert.Single(report("TIME"))
         Assert.True(File.Exists(Path.Combine(folder, ".htaccess")))
+        ' The sales register view is not in the database until the program's views are loaded.
+        Assert.Contains("Problem To Upload In Type:- BLS", allError)
+        Assert.False(File.Exists(Path.Combine(folder, "BLS.json")))
         Dim received = WaitForUpload(before)
         Assert.Equal(File.ReadAllBytes(Path.Combine(Application.StartupPath, "ApplicationData", "Latest.zip")), File.ReadAllBytes(Path.Combine(received, "blob.zip")))
         Dim fields = Newtonsoft.Json.Linq.JObject.Parse(File.ReadAllText(Path.Combine(received, "fields.json")))

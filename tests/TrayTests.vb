@@ -55,7 +55,7 @@ Public Class TrayTests
     Public Sub StartWithBothJsonFilesFillsTheTraySyncsAndSetsTheInterval()
         Dim data = Path.Combine(Application.StartupPath, "ApplicationData")
         File.WriteAllText(Path.Combine(data, "UserDetails.Json"), "{""status"":""success"",""user"":{""jsmid"":101,""gstin"":""24AAACT1234F1Z5"",""comp"":""ANAND SYNTHETICS"",""type"":""Textile"",""status"":""Active"",""expirydate"":""31/03/2030""}}")
-        File.WriteAllText(Path.Combine(data, "Assistant.Json"), "{""runatstartup"":true,""gst"":""24AAACT1234F1Z5"",""mono"":""9825000001"",""pass"":""textile123"",""servername"":""127.0.0.1,1"",""dbname"":""EVRARO"",""username"":""sa"",""password"":""secret""}")
+        File.WriteAllText(Path.Combine(data, "Assistant.Json"), "{""runatstartup"":true,""gst"":""24AAACT1234F1Z5"",""mono"":""9825000001"",""pass"":""textile123"",""servername"":""127.0.0.1,11433"",""dbname"":""EVRARO"",""username"":""sa"",""password"":""secret""}")
         File.WriteAllText(Path.Combine(Application.StartupPath, "EnableInterval.txt"), "30")
         allError = ""
         Try

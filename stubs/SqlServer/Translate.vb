@@ -15,6 +15,8 @@ Friend Module Translate
         s = Regex.Replace(s, "\bCONVERT\s*\(\s*(\w+(?:\s*\(\s*\d+\s*\))?)\s*,\s*([\w\.\s]+?)\s*\)", "CAST($2 AS $1)", Options)
         s = Regex.Replace(s, "\bDATENAME\s*\(\s*MONTH\s*,", "DATENAME_MONTH(", Options)
         s = Regex.Replace(s, "\bDATEDIFF\s*\(\s*DAY\s*,", "DATEDIFF_DAY(", Options)
+        ' SQL Server reads "2025ORDER BY" as a number and a keyword; PostgreSQL needs the space.
+        s = Regex.Replace(s, "'[^']*'|\b\d+(?=[A-Za-z_])", Function(m) If(m.Value.StartsWith("'"), m.Value, m.Value & " "))
         ' ALTER VIEW replaces the view whatever its columns were.
         Dim alter = Regex.Match(s, "^\s*ALTER\s+VIEW\s+([\w\.]+)", Options)
         If alter.Success Then s = "DROP VIEW IF EXISTS " & alter.Groups(1).Value & "; CREATE VIEW" & s.Substring(alter.Index + alter.Length - alter.Groups(1).Length - 1)
