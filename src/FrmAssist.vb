@@ -36,7 +36,11 @@ Partial Public Class FrmAssist
         Next
         Return False
     End Function
+    ''' <summary>Mono raises Load of the main form a second time from Application.Run; it runs once.</summary>
+    Private Loaded As Boolean
     Private Sub FrmAssist_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        If Loaded Then Exit Sub
+        Loaded = True
         ' The Help item shows the executable path; clicking it opens the install folder.
         MenuItem9.Text = Application.ExecutablePath
         ' This is to make main form invisible one it is loaded in first run
