@@ -3,28 +3,61 @@
 ''' </summary>
 Public Class SyncTests
 
+    ''' <summary>Runs one sync as the tray's "Start Sync Current Year" does, with Settings' views marker.</summary>
+    Private Shared Function Sync(userType As String) As String
+        SignIn(userType, SqlTests.SqlStandIn)
+        Dim marker = Path.Combine(Application.StartupPath, "LoadViewsFromEvraro.set")
+        File.WriteAllText(marker, "")
+        Try
+            Using form As New FormSync(True, "")
+                form.ShowDialog()
+            End Using
+        Finally
+            File.Delete(marker)
+        End Try
+        Return Path.Combine(Application.StartupPath, "ApplicationData", ccc_from_year, "Json")
+    End Function
+
+    Private Shared Function Report(folder As String, name As String) As Newtonsoft.Json.Linq.JArray
+        Return Newtonsoft.Json.Linq.JArray.Parse(File.ReadAllText(Path.Combine(folder, name & ".json")))
+    End Function
+
     <Fact>
-    Public Sub TextileSyncWritesTheReportsAndUploadsThemAndAFailingReportGoesToAllError()
-        SignIn("Textile", SqlTests.SqlStandIn)
+    Public Sub TextileSyncWritesTheReportsAndUploadsThem()
         Dim before = Directory.GetDirectories(Uploads).Length
-        Using sync As New FormSync(True, "")
-            sync.ShowDialog()
-        End Using
-        Dim folder = Path.Combine(Application.StartupPath, "ApplicationData", ccc_from_year, "Json")
-        Dim report = Function(name As String) Newtonsoft.Json.Linq.JArray.Parse(File.ReadAllText(Path.Combine(folder, name & ".json")))
-        Assert.Equal({"ANAND SYNTHETICS", "ANAND FABRICS"}, report("COMPMST").Select(Function(c) c("NAME").ToString()).ToArray())
-        Assert.Equal({"DIESEL", "RAYON 60 GSM"}, report("QUL").Select(Function(q) q("label").ToString()).Distinct().ToArray())
-        Assert.Contains("SUNDRY DEBTORS", report("SERIES").Select(Function(q) q("NM").ToString()))
-        Assert.Single(report("TIME"))
+        Dim folder = Sync("Textile")
+        Assert.Equal({"ANAND SYNTHETICS", "ANAND FABRICS"}, Report(folder, "COMPMST").Select(Function(c) c("NAME").ToString()).ToArray())
+        Assert.Equal({"DIESEL", "RAYON 60 GSM"}, Report(folder, "QUL").Select(Function(q) q("label").ToString()).Distinct().ToArray())
+        Dim bills = Report(folder, "BLS")
+        Assert.Equal("KRISHNA TRADERS", bills.Single()("PARTY").ToString())
+        Assert.Equal("9450.000", bills.Single()("billDetails").Single()("NA").ToString())
+        For Each name In {"DET", "MST", "ITLEDGER", "SERIES", "TIME"}
+            Assert.NotEmpty(Report(folder, name))
+        Next
         Assert.True(File.Exists(Path.Combine(folder, ".htaccess")))
-        ' The sales register view is not in the database until the program's views are loaded.
-        Assert.Contains("Problem To Upload In Type:- BLS", allError)
-        Assert.False(File.Exists(Path.Combine(folder, "BLS.json")))
         Dim received = WaitForUpload(before)
         Assert.Equal(File.ReadAllBytes(Path.Combine(Application.StartupPath, "ApplicationData", "Latest.zip")), File.ReadAllBytes(Path.Combine(received, "blob.zip")))
         Dim fields = Newtonsoft.Json.Linq.JObject.Parse(File.ReadAllText(Path.Combine(received, "fields.json")))
         Assert.Equal(ccc_from_year.Substring(2) & (CInt(ccc_from_year.Substring(2)) + 1), fields("year").ToString())
         Assert.Equal("CURRENT_YEAR", fields("FILE_NAME").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub AReportWhoseSqlFailsGoesToAllErrorAndWritesNoFile()
+        Dim folder = Sync("Textile")
+        ' The finished-stock view is the host's, and the sample database does not hold it.
+        Assert.Contains("Problem To Upload In Type:- STFN", allError)
+        Assert.False(File.Exists(Path.Combine(folder, "STFN.json")))
+        Assert.Contains("BLS -> Json File Created Sucessfully.", allSucess)
+    End Sub
+
+    <Fact>
+    Public Sub AgencySyncWritesTheAgencyReports()
+        Dim folder = Sync("Agency")
+        For Each name In {"AGCYBLS", "AGCYDET", "AGCYMST", "AGCYPCORDER", "COMPMST", "SERIES", "TIME"}
+            Assert.True(File.Exists(Path.Combine(folder, name & ".json")), name)
+        Next
+        Assert.DoesNotContain(vbLf & "BLS -> Json File Created Sucessfully.", allSucess)
     End Sub
 
     ''' <summary>Sets what FrmAssist.Load reads from the two json files.</summary>

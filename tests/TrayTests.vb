@@ -65,7 +65,7 @@ Public Class TrayTests
             Assert.Equal(13, tray.cms.Items.Count)
             Assert.True(tray.MenuItem5.Checked)
             Assert.Equal("Textile", [Type])
-            Assert.Contains("Problem To Upload In Type:- BLS", allError)
+            Assert.Contains("Problem To Upload In Type:- STFN", allError)
             Assert.True(tray.Timer1.Enabled)
             Assert.Equal(30 * 60 * 1000, tray.Timer1.Interval)
             tray.Timer1.Stop()

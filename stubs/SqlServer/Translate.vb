@@ -12,7 +12,11 @@ Friend Module Translate
         s = Regex.Replace(s, "\[([^\]]+)\]", "$1")
         s = Regex.Replace(s, "\bdbo\s*\.\s*", "", Options)
         s = Regex.Replace(s, "\bISNULL\s*\(", "COALESCE(", Options)
-        s = Regex.Replace(s, "\bCONVERT\s*\(\s*(\w+(?:\s*\(\s*\d+\s*\))?)\s*,\s*([\w\.\s]+?)\s*\)", "CAST($2 AS $1)", Options)
+        s = Convert(s)
+        ' A date written into the SQL text is read month first, as SQL Server's default language does.
+        s = Regex.Replace(s, "'(\d{1,2})/(\d{1,2})/(\d{4})'", "'$3-$1-$2'")
+        ' SQL Server turns the text of "CASE WHEN IsInt(x) = 1 THEN x ELSE 0" into a number by itself.
+        s = Regex.Replace(s, "((?:IsInt|ISNUMERIC)\s*\(\s*([\w\.]+)\s*\)\s*=\s*1\s+THEN\s+)\2\b", "$1CAST($2 AS INT)", Options)
         s = Regex.Replace(s, "\bDATENAME\s*\(\s*MONTH\s*,", "DATENAME_MONTH(", Options)
         s = Regex.Replace(s, "\bDATEDIFF\s*\(\s*DAY\s*,", "DATEDIFF_DAY(", Options)
         ' SQL Server reads "2025ORDER BY" as a number and a keyword; PostgreSQL needs the space.
@@ -21,6 +25,24 @@ Friend Module Translate
         Dim alter = Regex.Match(s, "^\s*ALTER\s+VIEW\s+([\w\.]+)", Options)
         If alter.Success Then s = "DROP VIEW IF EXISTS " & alter.Groups(1).Value & "; CREATE VIEW" & s.Substring(alter.Index + alter.Length - alter.Groups(1).Length - 1)
         Return s.Trim()
+    End Function
+
+    ''' <summary>CONVERT(type, expression) becomes CAST(expression AS type), the expression up to its closing parenthesis.</summary>
+    Private Function Convert(s As String) As String
+        Dim m = Regex.Match(s, "\bCONVERT\s*\(\s*(\w+(?:\s*\(\s*\d+\s*(?:,\s*\d+\s*)?\))?)\s*,", Options)
+        Do While m.Success
+            Dim depth = 1
+            Dim i = m.Index + m.Length
+            Do While depth > 0
+                If s(i) = "("c Then depth += 1
+                If s(i) = ")"c Then depth -= 1
+                i += 1
+            Loop
+            Dim expression = s.Substring(m.Index + m.Length, i - 1 - m.Index - m.Length)
+            s = s.Substring(0, m.Index) & "CAST(" & expression.Trim() & " AS " & m.Groups(1).Value & ")" & s.Substring(i)
+            m = Regex.Match(s, "\bCONVERT\s*\(\s*(\w+(?:\s*\(\s*\d+\s*(?:,\s*\d+\s*)?\))?)\s*,", Options)
+        Loop
+        Return s
     End Function
 
     ''' <summary>

@@ -12,6 +12,7 @@ CREATE FUNCTION month(d timestamp) RETURNS int AS $$ SELECT extract(month FROM d
 CREATE FUNCTION datename_month(d timestamp) RETURNS text AS $$ SELECT trim(to_char(d, 'Month')) $$ LANGUAGE sql IMMUTABLE;
 CREATE FUNCTION datediff_day(a timestamp, b timestamp) RETURNS int AS $$ SELECT (b::date - a::date) $$ LANGUAGE sql IMMUTABLE;
 CREATE FUNCTION isnumeric(v text) RETURNS int AS $$ SELECT CASE WHEN trim(v) ~ '^[+-]?[0-9]+(\.[0-9]+)?$' THEN 1 ELSE 0 END $$ LANGUAGE sql IMMUTABLE;
+CREATE FUNCTION isnumeric(v numeric) RETURNS int AS $$ SELECT 1 $$ LANGUAGE sql IMMUTABLE;
 CREATE FUNCTION isint(v text) RETURNS int AS $$ SELECT CASE WHEN trim(v) ~ '^[+-]?[0-9]+$' THEN 1 ELSE 0 END $$ LANGUAGE sql IMMUTABLE;
 
 CREATE TABLE J_COMPANY (CO_PATH varchar(10) PRIMARY KEY, CO_CODE int, CO_NAME varchar(100), CO_SHORT varchar(20),
@@ -113,6 +114,176 @@ CREATE TABLE I_SL_ORD_IT (CO_PATH varchar(100), ENT_NO int, TR_CODE int, TR_TYPE
 CREATE TABLE T_CASH_RPD (CO_PATH varchar(10), ENT_NO int, SR_NO int, SP_TYPE varchar(10), XX_ENT int, ADJUST numeric(18,2),
   TOT_DISC numeric(18,2), NEW varchar(1), PRIMARY KEY (CO_PATH, ENT_NO, SR_NO));
 
+-- The other tables and columns that the program's own views (FormSync.2.vb) read.
+CREATE TABLE I_AGENCY_SL_ORDER (AC_CODE int, BILL_DATE date, BR_CODE int, CO_PATH varchar(100), DL_CODE int, ENT_NO
+  int, LOT_NO varchar(100), NCBILL_NO varchar(100), OPEN_CLOSE varchar(100), REMARK_1 varchar(100), REMARK_2
+  varchar(100));
+CREATE TABLE I_JOB_ISSUE (AC_CODE int, CHLN_DATE date, CO_PATH varchar(100), ENT_NO int, ISS_PCS int, ISS_QTY
+  numeric(18,3), ITEM_CODE int, LAST_YEAR varchar(100), NCCHLN_NO varchar(100), REMARK_1 varchar(100), TR_CODE int);
+CREATE TABLE I_JOB_RECEIPT (AC_CODE int, AC_NAME varchar(100), BILL_DATE date, CO_PATH varchar(100), ENT_NO int,
+  NCBILL_NO varchar(100), REMARK_1 varchar(100), TR_CODE int);
+CREATE TABLE I_JOB_REC_IT (AC_CODE int, BR_CODE int, CHLN_DATE date, CHLN_NO int, CONS_PCS int, CONS_QTY
+  numeric(18,3), CO_CODE int, CO_PATH varchar(100), CP varchar(100), CUT_PEND varchar(100), ENT_NO int, FLT_CODE int,
+  GP_CODE int, GP_CUT numeric(18,3), GP_PCS int, GP_TP varchar(100), INWARDLINKNO varchar(100), ISS_PCS int, ISS_QTY
+  numeric(18,3), ITEM_CODE int, IT_AMOUNT numeric(18,3), IT_CUT numeric(18,3), IT_PCS int, IT_RATE numeric(18,3),
+  JOB_CARDNO varchar(100), JOB_RATE numeric(18,3), LAST_YEAR varchar(100), LOTNO varchar(100), NCCHLN_NO varchar(100),
+  NO_SR int, PLAIN_PCS int, PLAIN_QTY numeric(18,3), PU_CODE int, RATE_PER numeric(18,3), REC_QTY numeric(18,3),
+  REF_CHNO varchar(100), REMARK_1 varchar(100), REMARK_2 varchar(100), SGC varchar(100), SHORT_PCS int, SHORT_QTY
+  numeric(18,3), SH_TG varchar(100), SND_ENTNO int, SND_ENT_SRNO int, SND_QTY numeric(18,3), SND_QTY_TP numeric(18,3),
+  SRAL_NO int, SR_NO int, TR_CODE int);
+CREATE TABLE I_MILL_GP (AC_CODE int, BILL_DATE date, CO_PATH varchar(100), ENT_NO int, IT_PCS int, NCBILL_NO
+  varchar(100), REC_QTY numeric(18,3), REMARK_1 varchar(100), SHORT_QTY numeric(18,3), SH_TG varchar(100), SND_ENTNO
+  int, SND_QTY numeric(18,3), SRAL_NO int, TO_PCS int, TO_REC_QTY numeric(18,3));
+CREATE TABLE I_MILL_IT (AC_CODE int, CHLN_DATE date, CO_PATH varchar(100), ENT_NO int, ISS_KGS numeric(18,3), ISS_PCS
+  int, ISS_QTY numeric(18,3), ITEM_CODE int, IT_PCS int, IT_RATE numeric(18,3), PU_CODE int, PU_RATE numeric(18,3),
+  REC_KGS numeric(18,3), SHORT_KGS numeric(18,3), SND_ENTNO int, SND_QTY numeric(18,3));
+ALTER TABLE MST_ACG_MAST ADD IF NOT EXISTS GRCHR_CODE int;
+CREATE TABLE MST_AC_MAIN_MAST (AC_CODE int, AC_NAME varchar(100), CO_PATH varchar(100));
+ALTER TABLE MST_AC_MAST ADD IF NOT EXISTS ABWML_TYPE varchar(100), ADD IF NOT EXISTS AC_ALIAS varchar(100), ADD IF NOT
+  EXISTS AC_BANK_1 varchar(100), ADD IF NOT EXISTS AC_BANK_2 varchar(100), ADD IF NOT EXISTS AC_NO_1 varchar(100), ADD
+  IF NOT EXISTS AC_NO_2 varchar(100), ADD IF NOT EXISTS ADD_3 varchar(100), ADD IF NOT EXISTS ADHAR_NO varchar(100), ADD
+  IF NOT EXISTS AGCY_NCBILL_NO varchar(100), ADD IF NOT EXISTS AL_HEAD1 varchar(100), ADD IF NOT EXISTS AL_HEAD2
+  varchar(100), ADD IF NOT EXISTS AMT_1 numeric(18,3), ADD IF NOT EXISTS AMT_2 numeric(18,3), ADD IF NOT EXISTS
+  AREA_CODE int, ADD IF NOT EXISTS BILL_DATE date, ADD IF NOT EXISTS BOOK_NO int, ADD IF NOT EXISTS BOOK_YN
+  varchar(100), ADD IF NOT EXISTS BRK_COMMI numeric(18,3), ADD IF NOT EXISTS CAPITAL numeric(18,3), ADD IF NOT EXISTS
+  CHLN_DATE date, ADD IF NOT EXISTS CH_STATUS varchar(100), ADD IF NOT EXISTS CL_BAL numeric(18,3), ADD IF NOT EXISTS
+  CL_DRCR varchar(100), ADD IF NOT EXISTS COMMI_AMT numeric(18,3), ADD IF NOT EXISTS COMMI_PER numeric(18,3), ADD IF NOT
+  EXISTS CONTACT_PERSON numeric(18,3), ADD IF NOT EXISTS CO_CODE int, ADD IF NOT EXISTS CREATE_DATE date, ADD IF NOT
+  EXISTS CR_AMT numeric(18,3), ADD IF NOT EXISTS CST_NO varchar(100), ADD IF NOT EXISTS DHARA_PER numeric(18,3), ADD IF
+  NOT EXISTS DIST varchar(100), ADD IF NOT EXISTS DL_CODE int, ADD IF NOT EXISTS DR_AMT numeric(18,3), ADD IF NOT EXISTS
+  DTL_SMRY varchar(100), ADD IF NOT EXISTS DUE_DATE date, ADD IF NOT EXISTS DUE_DAYS int, ADD IF NOT EXISTS EDU_PER
+  numeric(18,3), ADD IF NOT EXISTS EMAIL varchar(100), ADD IF NOT EXISTS ENT_NO int, ADD IF NOT EXISTS EWAY_PASS
+  varchar(100), ADD IF NOT EXISTS E_COMM varchar(100), ADD IF NOT EXISTS FADD_1 varchar(100), ADD IF NOT EXISTS FADD_2
+  varchar(100), ADD IF NOT EXISTS FDIST varchar(100), ADD IF NOT EXISTS FMOBILE varchar(100), ADD IF NOT EXISTS FPHONE
+  varchar(100), ADD IF NOT EXISTS FREIGHT numeric(18,3), ADD IF NOT EXISTS FSTATE varchar(100), ADD IF NOT EXISTS
+  FST_NAME varchar(100), ADD IF NOT EXISTS GST_AMT numeric(18,3), ADD IF NOT EXISTS GST_NO varchar(100), ADD IF NOT
+  EXISTS GST_PER numeric(18,3), ADD IF NOT EXISTS HASTE varchar(100), ADD IF NOT EXISTS HEAD1 varchar(100), ADD IF NOT
+  EXISTS HEAD2 varchar(100), ADD IF NOT EXISTS HEAD3 varchar(100), ADD IF NOT EXISTS IDX_CD int, ADD IF NOT EXISTS
+  INCLUD_TAX varchar(100), ADD IF NOT EXISTS INT_PER numeric(18,3), ADD IF NOT EXISTS LOT_NO varchar(100), ADD IF NOT
+  EXISTS LR_DATE date, ADD IF NOT EXISTS LR_NO varchar(100), ADD IF NOT EXISTS MAX_LVL int, ADD IF NOT EXISTS MIN_LVL
+  varchar(100), ADD IF NOT EXISTS NCBILL_NO varchar(100), ADD IF NOT EXISTS NCCHLN_NO varchar(100), ADD IF NOT EXISTS
+  NET_TOT numeric(18,3), ADD IF NOT EXISTS OPEN_CLOSE varchar(100), ADD IF NOT EXISTS OP_BAL numeric(18,3), ADD IF NOT
+  EXISTS OP_DRCR varchar(100), ADD IF NOT EXISTS ORD_DATE date, ADD IF NOT EXISTS ORD_NO varchar(100), ADD IF NOT EXISTS
+  OTH_AMT numeric(18,3), ADD IF NOT EXISTS OTH_PER numeric(18,3), ADD IF NOT EXISTS PAGE_NO varchar(100), ADD IF NOT
+  EXISTS PAN_NO varchar(100), ADD IF NOT EXISTS PER_1 numeric(18,3), ADD IF NOT EXISTS PER_2 numeric(18,3), ADD IF NOT
+  EXISTS PHONE_O varchar(100), ADD IF NOT EXISTS PHONE_R varchar(100), ADD IF NOT EXISTS PM_1 varchar(100), ADD IF NOT
+  EXISTS PM_2 varchar(100), ADD IF NOT EXISTS REMARK_1 varchar(100), ADD IF NOT EXISTS REMARK_2 varchar(100), ADD IF NOT
+  EXISTS ROUND_OFF numeric(18,3), ADD IF NOT EXISTS ROW_FINISH varchar(100), ADD IF NOT EXISTS SALESMN_CODE int, ADD IF
+  NOT EXISTS SGC varchar(100), ADD IF NOT EXISTS SRAL_NO int, ADD IF NOT EXISTS STATE varchar(100), ADD IF NOT EXISTS
+  STATUS varchar(100), ADD IF NOT EXISTS STATUS_SUPPLIER varchar(100), ADD IF NOT EXISTS SUB_TOT numeric(18,3), ADD IF
+  NOT EXISTS SUR_PER numeric(18,3), ADD IF NOT EXISTS TAXABLE_AMT numeric(18,3), ADD IF NOT EXISTS TAX_RETAIL
+  varchar(100), ADD IF NOT EXISTS TCS_AMT numeric(18,3), ADD IF NOT EXISTS TCS_PER numeric(18,3), ADD IF NOT EXISTS
+  TDS_PER numeric(18,3), ADD IF NOT EXISTS TIK_UN int, ADD IF NOT EXISTS TO_KGS numeric(18,3), ADD IF NOT EXISTS TO_PCS
+  int, ADD IF NOT EXISTS TO_QTY numeric(18,3), ADD IF NOT EXISTS TO_QTY1 numeric(18,3), ADD IF NOT EXISTS TRNS_CODE int,
+  ADD IF NOT EXISTS TR_CODE int, ADD IF NOT EXISTS TT_SALE varchar(100), ADD IF NOT EXISTS T_ADD numeric(18,3), ADD IF
+  NOT EXISTS T_LESS numeric(18,3), ADD IF NOT EXISTS VIEW_LOG varchar(100), ADD IF NOT EXISTS WEBSITE varchar(100), ADD
+  IF NOT EXISTS WEIGHT numeric(18,3);
+CREATE TABLE MST_DRAW_BANK (AC_CODE int, AC_NAME varchar(100), CO_PATH varchar(100), MST_CODE int, MST_NAME
+  varchar(100));
+CREATE TABLE MST_ITG_MAST (CO_PATH varchar(100), GRIT_CODE int, GRIT_NAME varchar(100));
+CREATE TABLE MST_STATION (CO_PATH varchar(100), ST_CODE int, ST_NAME varchar(100));
+CREATE TABLE MST_TYPE (CO_PATH varchar(100), MST_CODE int, MST_NAME varchar(100));
+CREATE TABLE MST_UNIT (CO_PATH varchar(100), UNIT_CODE int, UNIT_NAME varchar(100));
+CREATE TABLE T_AGENCY (AC_CODE int, AGCY_NCBILL_NO varchar(100), AL_HEAD1 varchar(100), AL_HEAD2 varchar(100), AMT_1
+  numeric(18,3), AMT_2 numeric(18,3), BILL_DATE date, BOOK_NO int, BR_CODE int, CHLN_DATE date, COMMI_AMT numeric(18,3),
+  COMMI_PER numeric(18,3), CO_PATH varchar(100), DL_CODE int, DUE_DATE date, DUE_DAYS int, ENT_NO int, FREIGHT
+  numeric(18,3), GST_AMT numeric(18,3), GST_PER numeric(18,3), HASTE varchar(100), LOT_NO varchar(100), LR_DATE date,
+  LR_NO varchar(100), NCBILL_NO varchar(100), NCCHLN_NO varchar(100), NET_TOT numeric(18,3), OPEN_CLOSE varchar(100),
+  ORD_DATE date, ORD_NO varchar(100), OTH_AMT numeric(18,3), OTH_PER numeric(18,3), PER_1 numeric(18,3), PER_2
+  numeric(18,3), PM_1 varchar(100), PM_2 varchar(100), REMARK_1 varchar(100), REMARK_2 varchar(100), ROUND_OFF
+  numeric(18,3), SGC varchar(100), SRAL_NO int, STATUS varchar(100), STATUS_SUPPLIER varchar(100), ST_CODE int, SUB_TOT
+  numeric(18,3), TAXABLE_AMT numeric(18,3), TCS_AMT numeric(18,3), TCS_PER numeric(18,3), TO_KGS numeric(18,3), TO_PCS
+  int, TO_QTY numeric(18,3), TO_QTY1 numeric(18,3), TRNS_CODE int, TR_CODE int, T_ADD numeric(18,3), T_LESS
+  numeric(18,3), WEIGHT numeric(18,3));
+CREATE TABLE T_AGENCY_CASH_RPD (AC_CODE int, AC_NAME varchar(100), ADJUST numeric(18,3), CO_PATH varchar(100), ENT_NO
+  int, SP_TYPE varchar(100), TOT_DISC numeric(18,3), XX_ENT int);
+CREATE TABLE T_AGENCY_ITEM (CO_PATH varchar(100), ENT_NO int, ITEM_CODE int, IT_AMOUNT numeric(18,3), IT_CUT
+  numeric(18,3), IT_DISC1 varchar(100), IT_DISC2 varchar(100), IT_DISC3 varchar(100), IT_DISC4 varchar(100), IT_DISC5
+  varchar(100), IT_FLD int, IT_PCS int, IT_QTY numeric(18,3), IT_QTY1 numeric(18,3), IT_RATE numeric(18,3), SR_NO int,
+  STOCK_CP varchar(100), TR_CODE int, UNIT_CODE int);
+CREATE TABLE T_AGENCY_SL_RETU (ACC_BILL varchar(100), AC_CODE int, BILL_DATE date, CO_PATH varchar(100), DL_CODE int,
+  ENT_NO int, LR_NO varchar(100), NCBILL_NO varchar(100), NET_TOT numeric(18,3), OLD_NEW varchar(100), REC_AMT
+  numeric(18,3), REC_PAY varchar(100), RG_AMT numeric(18,3), SPO varchar(100), SRAL_NO int, TAXABLE_AMT numeric(18,3),
+  TO_PCS int, TO_QTY numeric(18,3), TR_CODE int, XX_ENT int);
+CREATE TABLE T_AGENCY_TRANDATA (ACC_PAY varchar(100), AC_CODE int, CO_PATH varchar(100), CR_AMOUNT numeric(18,3),
+  DR_AMOUNT numeric(18,3), ENT_DATE date, ENT_NO int, NCBILL_NO varchar(100), OPEN_CLOSE varchar(100), SP_TYPE
+  varchar(100), SR_NO int, TR_CODE int);
+CREATE TABLE T_CASH_MN (ACC_BILL varchar(100), ACC_PAY varchar(100), AC_CODE int, BILL_DATE date, BILL_NO int, BR_CODE
+  int, CB_ENT int, CHQ_CODE int, CHQ_DD_NO varchar(100), CLEAR_DATE date, CO_PATH varchar(100), CR_AMOUNT numeric(18,3),
+  DIS_PER1 numeric(18,3), DR_AMOUNT numeric(18,3), ENT_DATE date, ENT_NO int, IT_PCS int, IT_QTY numeric(18,3), LR_NO
+  varchar(100), NCBILL_NO varchar(100), NET_TOT numeric(18,3), OPEN_CLOSE varchar(100), ORD_NO varchar(100), PEND
+  varchar(100), PER_1 numeric(18,3), REC_AMT numeric(18,3), REC_PAY varchar(100), REMARK_1 varchar(100), REMARK_2
+  varchar(100), REMARK_3 varchar(100), RG_AMT numeric(18,3), SPO varchar(100), SP_TYPE varchar(100), SR_NO int,
+  TAXABLE_AMT numeric(18,3), TDS_AMT numeric(18,3), TIK_UN int, TO_PCS int, TO_REC_QTY numeric(18,3), TR_CODE int,
+  TR_TYPE varchar(100));
+ALTER TABLE T_CASH_RPD ADD IF NOT EXISTS AC_CODE int, ADD IF NOT EXISTS AC_NAME varchar(100);
+CREATE TABLE T_PURCHASE (AC_CODE int, ADD_AMT1 numeric(18,3), ADD_AMT1_HEAD varchar(100), AL_HEAD1 varchar(100),
+  AL_HEAD2 varchar(100), AMT_1 numeric(18,3), AMT_2 numeric(18,3), AMT_3 numeric(18,3), AMT_4 numeric(18,3), AMT_5
+  numeric(18,3), AMT_6 numeric(18,3), AMT_7 numeric(18,3), BILL_DATE date, BR_CODE int, CESS_AMT numeric(18,3), CESS_PER
+  numeric(18,3), CGST_AMT numeric(18,3), CGST_PER numeric(18,3), CHLN_DATE date, CO_CODE int, CO_PATH varchar(100),
+  CREATED_BY varchar(100), CREATED_TIME timestamp, DL_CODE int, DUE_DATE date, DUE_DAYS int, EDU_AMT numeric(18,3),
+  EDU_PER numeric(18,3), ENT_NO int, EXTRA_ADDLESS varchar(100), FREIGHT numeric(18,3), HASTE varchar(100), IGST_AMT
+  numeric(18,3), IGST_PER numeric(18,3), ITC_ELIGI varchar(100), LAST_YEAR varchar(100), LOT_NO varchar(100), LR_DATE
+  date, LR_NO varchar(100), MODIFY_BY varchar(100), MODIFY_TIME timestamp, NCBILL_NO varchar(100), NCCHLN_NO
+  varchar(100), NET_TOT numeric(18,3), ON_TDS_AMT numeric(18,3), OPEN_CLOSE varchar(100), ORD_DATE date, ORD_NO
+  varchar(100), OTH_TR_CODE int, PER_1 numeric(18,3), PER_2 numeric(18,3), PER_3 numeric(18,3), PER_4 numeric(18,3),
+  PER_5 numeric(18,3), PER_6 numeric(18,3), PER_7 numeric(18,3), PM_1 varchar(100), PM_2 varchar(100), PM_3
+  varchar(100), PM_4 varchar(100), PM_5 varchar(100), PM_6 varchar(100), PM_7 varchar(100), RD_AMT1 numeric(18,3),
+  REMARK_1 varchar(100), REMARK_2 varchar(100), ROUND_OFF numeric(18,3), RVRS_CHRG_AMT numeric(18,3), RVRS_CHRG_YN
+  varchar(100), R_CON_DATE date, SEND_ENTNO int, SGC varchar(100), SGST_AMT numeric(18,3), SGST_PER numeric(18,3),
+  SL_BILLNO varchar(100), SRAL_NO int, STATUS varchar(100), ST_CODE int, SUB_TOT numeric(18,3), TAXABLE_AMT
+  numeric(18,3), TCS_AMT numeric(18,3), TCS_PER numeric(18,3), TDS_AMT numeric(18,3), TDS_CODE int, TDS_PER
+  numeric(18,3), TO_KGS numeric(18,3), TO_PCS int, TO_QTY numeric(18,3), TO_QTY1 numeric(18,3), TRNS_CODE int, TR_CODE
+  int, TY_CODE int, T_ADD numeric(18,3), T_LESS numeric(18,3), T_TDS_AMT numeric(18,3), T_TDS_PER numeric(18,3), WEIGHT
+  numeric(18,3), XX_ENTNO int);
+CREATE TABLE T_PUR_ITEM (CO_PATH varchar(100), ENT_NO int, ITEM_CODE int, IT_DISC1 varchar(100), IT_PCS int, IT_QTY
+  numeric(18,3), IT_RATE numeric(18,3));
+CREATE TABLE T_PU_ITEM (CO_PATH varchar(100), DISC_AMT1 numeric(18,3), DISC_AMT2 numeric(18,3), DISC_AMT5
+  numeric(18,3), ENT_NO int, ITEM_CODE int, IT_AMOUNT numeric(18,3), IT_CUT numeric(18,3), IT_DISC1 varchar(100),
+  IT_DISC2 varchar(100), IT_DISC3 varchar(100), IT_FLD int, IT_KGS numeric(18,3), IT_NET_AMOUNT numeric(18,3), IT_PCS
+  int, IT_QTY numeric(18,3), IT_QTY1 numeric(18,3), IT_RATE numeric(18,3), SR_NO int, VAT_AMT1 numeric(18,3), VAT_AMT2
+  numeric(18,3));
+CREATE TABLE T_PU_RETU (AC_CODE int, BILL_DATE date, CO_PATH varchar(100), ENT_NO int, NCBILL_NO varchar(100), TR_CODE
+  int);
+ALTER TABLE T_SALES ADD IF NOT EXISTS AMT_1 numeric(18,3), ADD IF NOT EXISTS AMT_6 numeric(18,3), ADD IF NOT EXISTS
+  BILL_NO int, ADD IF NOT EXISTS BRKCOMMI_PER numeric(18,3), ADD IF NOT EXISTS IGST_AMT numeric(18,3), ADD IF NOT EXISTS
+  LR_NO varchar(100), ADD IF NOT EXISTS MODIFY_BY varchar(100), ADD IF NOT EXISTS MODIFY_TIME timestamp, ADD IF NOT
+  EXISTS NCCHLN_NO varchar(100), ADD IF NOT EXISTS ON_TDS_AMT numeric(18,3), ADD IF NOT EXISTS PER_4 numeric(18,3), ADD
+  IF NOT EXISTS PM_4 varchar(100), ADD IF NOT EXISTS SEND_ENTNO int, ADD IF NOT EXISTS STATUS varchar(100), ADD IF NOT
+  EXISTS TO_QTY1 numeric(18,3);
+CREATE TABLE T_SLR_ITEM (CO_PATH varchar(100), ENT_NO int, ITEM_CODE int, IT_DISC1 varchar(100), IT_PCS int, IT_QTY
+  numeric(18,3), IT_RATE numeric(18,3));
+ALTER TABLE T_SL_ITEM ADD IF NOT EXISTS DIS_PER1 numeric(18,3), ADD IF NOT EXISTS IT_DISC2 varchar(100), ADD IF NOT
+  EXISTS IT_KGS numeric(18,3), ADD IF NOT EXISTS RD_AMT1 numeric(18,3);
+CREATE TABLE T_SL_RETU (AC_CODE int, BILL_DATE date, CO_PATH varchar(100), ENT_NO int, NCBILL_NO varchar(100), TR_CODE
+  int);
+ALTER TABLE T_TRANDATA ADD IF NOT EXISTS ACC_PAY varchar(100), ADD IF NOT EXISTS OPEN_CLOSE varchar(100), ADD IF NOT
+  EXISTS REMARK_1 varchar(100), ADD IF NOT EXISTS SR_NO int, ADD IF NOT EXISTS TDS_AMT numeric(18,3);
+CREATE TABLE T_UNADJUST (ACC_BILL varchar(100), AC_CODE int, CO_PATH varchar(100), ENT_NO int, NCSRAL_NO varchar(100),
+  REC_AMT numeric(18,3), REC_DATE date, REMARK_1 varchar(100), REMARK_2 varchar(100), STATUS varchar(100), TR_CODE int);
+ALTER TABLE I_JOB_RECEIPT ADD BR_CODE int;
+CREATE TABLE T_AGENCY_CASH_MN (LIKE T_CASH_MN);
+CREATE TABLE T_OS_BILL (LIKE T_CASH_MN);
+CREATE TABLE T_AGENCY_OS_BILL (LIKE T_CASH_MN);
+CREATE TABLE T_JV_GST_BILL (LIKE T_CASH_RPD);
+CREATE TABLE I_AGENCY_SL_ORD_IT (LIKE I_SL_ORD_IT);
+ALTER TABLE T_AGENCY_ITEM ADD XX_ENT_NO int, ADD XX_SR_NO int;
+ALTER TABLE I_MILL_IT ADD SRAL_NO int, ADD SH_TG numeric(18,3), ADD SHORT_QTY numeric(18,3), ADD REC_QTY numeric(18,3);
+CREATE TABLE I_MILL_CH (LIKE I_MILL_GP);
+CREATE TABLE I_MILL_DT (LIKE I_MILL_GP);
+-- The views name one table's columns under several aliases: every bill, entry and ledger table takes
+-- every column that any of them is read with.
+DO $$ DECLARE t record; c record; BEGIN
+  FOR t IN SELECT table_name FROM information_schema.tables WHERE table_schema = 'public' AND table_type = 'BASE TABLE'
+    AND table_name ~ '^(t|i)_' AND table_name NOT IN ('i_mill_it', 'i_sl_challan', 'i_sl_ch_it', 't_sales', 't_sl_item', 't_trandata',
+      'i_sl_order', 'i_sl_ord_it') LOOP
+    FOR c IN SELECT DISTINCT ON (column_name) column_name, data_type FROM information_schema.columns
+      WHERE table_schema = 'public' AND table_name ~ '^(t|i)_' AND column_name NOT IN
+        (SELECT column_name FROM information_schema.columns WHERE table_name = t.table_name) LOOP
+      EXECUTE format('ALTER TABLE %I ADD %I %s', t.table_name, c.column_name, c.data_type);
+    END LOOP;
+  END LOOP; END $$;
+
 CREATE VIEW VW_MST_AC_MAST AS SELECT A.*, T.TRNS_NAME FROM MST_AC_MAST A LEFT JOIN MST_TR_PORT T ON A.CO_PATH = T.CO_PATH AND T.TRNS_CODE = 1;
 
 -- The two companies keep the financial year (April to March) of the day the script is loaded.
@@ -142,3 +313,17 @@ INSERT INTO I_SL_CHALLAN (CO_PATH, ENT_NO, TR_CODE, NCCHLN_NO, CHLN_NO, CHLN_DAT
   VALUES ('A01', 1, 101, '1', 1, '2025-05-02', '2025-05-02', 101, 1, 100, 9050, 9050, 'F', '9825000001');
 INSERT INTO I_SL_CH_IT (CO_PATH, TR_TYPE, ENT_NO, SR_NO, TR_CODE, ITEM_CODE, IT_QTY, IT_RATE, IT_AMOUNT, UNIT_CODE, STOCK_CP)
   VALUES ('A01', 'SL', 1, 1, 101, 11, 100, 90.50, 9050, 2, 'P');
+-- A sales bill of the current year with its item and its ledger row, for the sales reports.
+INSERT INTO MST_AC_MAST (CO_PATH, AC_CODE, AC_NAME, GRAC_CODE, ST_CODE, BR_CODE, MN_UND, MN_CODE, BOOK_CD) VALUES ('A01', 0, '-', 1, 0, 0, 'M', 0, '');
+INSERT INTO MST_AC_MAIN_MAST SELECT AC_CODE, AC_NAME, CO_PATH FROM MST_AC_MAST;
+INSERT INTO MST_STATION VALUES ('A01', 0, '-'), ('A01', 1, 'SURAT'), ('A01', 2, 'MUMBAI'), ('B01', 1, 'SURAT');
+INSERT INTO MST_TYPE VALUES ('A01', 0, 'GST'), ('B01', 0, 'GST');
+INSERT INTO MST_ITG_MAST VALUES ('A01', 1, 'FUEL'), ('A01', 2, 'FABRIC'), ('B01', 1, 'FUEL');
+INSERT INTO T_SALES (CO_PATH, CO_CODE, ENT_NO, TR_CODE, BILL_NO, NCBILL_NO, BILL_DATE, AC_CODE, DL_CODE, BR_CODE, ST_CODE, TRNS_CODE, TY_CODE,
+  TO_PCS, TO_QTY, SUB_TOT, TAXABLE_AMT, SGST_PER, CGST_PER, SGST_AMT, CGST_AMT, IGST_AMT, TCS_AMT, NET_TOT, T_ADD, T_LESS, LR_NO, LR_DATE, LOT_NO, REMARK_1)
+  SELECT 'A01', 1, 1, 1, 1, '1', FROM_DATE + 30, 101, 0, 201, 1, 1, 0, 20, 100, 9000, 9000, 2.5, 2.5, 225, 225, 0, 0, 9450, 0, 0, 'LR1', FROM_DATE + 30, '', ''
+  FROM J_COMPANY WHERE CO_PATH = 'A01';
+INSERT INTO T_SL_ITEM (CO_PATH, ENT_NO, SR_NO, TR_CODE, TR_TYPE, NCBILL_NO, BILL_DATE, ITEM_CODE, IT_PCS, IT_QTY, IT_RATE, IT_AMOUNT, HSN_CODE, IT_FLD)
+  SELECT 'A01', 1, 1, 1, 'SL', '1', FROM_DATE + 30, 12, 20, 100, 90, 9000, '5408', 0 FROM J_COMPANY WHERE CO_PATH = 'A01';
+INSERT INTO T_TRANDATA (CO_PATH, CO_CODE, ENT_NO, ENT_DATE, TR_TYPE, SR_NO, NCBILL_NO, TR_CODE, AC_CODE, DR_AMOUNT, CR_AMOUNT, SP_TYPE, PEND, BILL_NO)
+  SELECT 'A01', 1, 1, FROM_DATE + 30, 'SL', 0, '1', 1, 101, 9450, 0, '1SL', 'P', 1 FROM J_COMPANY WHERE CO_PATH = 'A01';
