@@ -31,6 +31,8 @@ Public Class SyncTests
         Dim bills = Report(folder, "BLS")
         Assert.Equal("KRISHNA TRADERS", bills.Single()("PARTY").ToString())
         Assert.Equal("9450.000", bills.Single()("billDetails").Single()("NA").ToString())
+        Assert.Equal("9450.000", Report(folder, "OUTSTANDING").Single()("billDetails").Single()("TBL").ToString())
+        Assert.Contains("DIESEL", Report(folder, "SLIP").ToString())
         For Each name In {"DET", "MST", "ITLEDGER", "SERIES", "TIME"}
             Assert.NotEmpty(Report(folder, name))
         Next
