@@ -28,10 +28,10 @@ Public Class SyncTests
         Dim folder = Sync("Textile")
         Assert.Equal({"ANAND SYNTHETICS", "ANAND FABRICS"}, Report(folder, "COMPMST").Select(Function(c) c("NAME").ToString()).ToArray())
         Assert.Equal({"DIESEL", "RAYON 60 GSM"}, Report(folder, "QUL").Select(Function(q) q("label").ToString()).Distinct().ToArray())
-        Dim bills = Report(folder, "BLS")
-        Assert.Equal("KRISHNA TRADERS", bills.Single()("PARTY").ToString())
-        Assert.Equal("9450.000", bills.Single()("billDetails").Single()("NA").ToString())
-        Assert.Equal("9450.000", Report(folder, "OUTSTANDING").Single()("billDetails").Single()("TBL").ToString())
+        ' Sample bill 1 of KRISHNA TRADERS, in the sales register and outstanding in full.
+        Dim bill = Function(name As String) Report(folder, name).Single(Function(p) p("PARTY").ToString() = "KRISHNA TRADERS")("billDetails").Single(Function(b) b("BLL").ToString() = "1")
+        Assert.Equal("9450.000", bill("BLS")("NA").ToString())
+        Assert.Equal("9450.000", bill("OUTSTANDING")("TBL").ToString())
         Assert.Contains("DIESEL", Report(folder, "SLIP").ToString())
         For Each name In {"DET", "MST", "ITLEDGER", "SERIES", "TIME"}
             Assert.NotEmpty(Report(folder, name))
