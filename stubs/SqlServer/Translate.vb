@@ -28,8 +28,10 @@ Friend Module Translate
     End Function
 
     ''' <summary>CONVERT(type, expression) becomes CAST(expression AS type), the expression up to its closing parenthesis.</summary>
+    Private ReadOnly ConvertStart As New Regex("\bCONVERT\s*\(\s*(\w+(?:\s*\(\s*\d+\s*(?:,\s*\d+\s*)?\))?)\s*,", Options)
+
     Private Function Convert(s As String) As String
-        Dim m = Regex.Match(s, "\bCONVERT\s*\(\s*(\w+(?:\s*\(\s*\d+\s*(?:,\s*\d+\s*)?\))?)\s*,", Options)
+        Dim m = ConvertStart.Match(s)
         Do While m.Success
             Dim depth = 1
             Dim i = m.Index + m.Length
@@ -40,7 +42,7 @@ Friend Module Translate
             Loop
             Dim expression = s.Substring(m.Index + m.Length, i - 1 - m.Index - m.Length)
             s = s.Substring(0, m.Index) & "CAST(" & expression.Trim() & " AS " & m.Groups(1).Value & ")" & s.Substring(i)
-            m = Regex.Match(s, "\bCONVERT\s*\(\s*(\w+(?:\s*\(\s*\d+\s*(?:,\s*\d+\s*)?\))?)\s*,", Options)
+            m = ConvertStart.Match(s)
         Loop
         Return s
     End Function
