@@ -4,10 +4,10 @@
 Public Class SyncTests
 
     ''' <summary>Runs one sync as the tray's "Start Sync Current Year" does, with Settings' views marker.</summary>
-    Private Shared Function Sync(userType As String) As String
+    Private Shared Function Sync(userType As String, Optional withViews As Boolean = True) As String
         SignIn(userType, SqlTests.SqlStandIn)
         Dim marker = Path.Combine(Application.StartupPath, "LoadViewsFromEvraro.set")
-        File.WriteAllText(marker, "")
+        If withViews Then File.WriteAllText(marker, "")
         Try
             Using form As New FormSync(True, "")
                 form.ShowDialog()
@@ -46,10 +46,14 @@ Public Class SyncTests
 
     <Fact>
     Public Sub AReportWhoseSqlFailsGoesToAllErrorAndWritesNoFile()
-        Dim folder = Sync("Textile")
-        ' The finished-stock view is the host's, and the sample database does not hold it.
-        Assert.Contains("Problem To Upload In Type:- STFN", allError)
-        Assert.False(File.Exists(Path.Combine(folder, "STFN.json")))
+        ' Without the views marker the sync does not create the ledger view it reads.
+        SignIn("Textile", SqlTests.SqlStandIn)
+        QueryToDataTable("DROP VIEW APP_VW_LEDGER_ACCOUNT")
+        Dim appData = Path.Combine(Application.StartupPath, "ApplicationData")
+        If Directory.Exists(appData) Then Directory.Delete(appData, True)
+        Dim folder = Sync("Textile", withViews:=False)
+        Assert.Contains("Problem To Upload In Type:- LEDGER", allError)
+        Assert.False(File.Exists(Path.Combine(folder, "LEDGER.json")))
         Assert.Contains("BLS -> Json File Created Sucessfully.", allSucess)
     End Sub
 

@@ -57,7 +57,7 @@ Public Class TrayTests
         File.WriteAllText(Path.Combine(data, "UserDetails.Json"), "{""status"":""success"",""user"":{""jsmid"":101,""gstin"":""24AAACT1234F1Z5"",""comp"":""ANAND SYNTHETICS"",""type"":""Textile"",""status"":""Active"",""expirydate"":""31/03/2030""}}")
         File.WriteAllText(Path.Combine(data, "Assistant.Json"), "{""runatstartup"":true,""gst"":""24AAACT1234F1Z5"",""mono"":""9825000001"",""pass"":""textile123"",""servername"":""127.0.0.1,11433"",""dbname"":""EVRARO"",""username"":""sa"",""password"":""secret""}")
         File.WriteAllText(Path.Combine(Application.StartupPath, "EnableInterval.txt"), "30")
-        allError = ""
+        allSucess = ""
         Try
             ' The tray form lives on, as it does for the whole run of the program.
             Dim tray As New FrmAssist
@@ -65,7 +65,7 @@ Public Class TrayTests
             Assert.Equal(13, tray.cms.Items.Count)
             Assert.True(tray.MenuItem5.Checked)
             Assert.Equal("Textile", [Type])
-            Assert.Contains("Problem To Upload In Type:- STFN", allError)
+            Assert.Contains("COMP MAST -> Json File Created Sucessfully.", allSucess)
             Assert.True(tray.Timer1.Enabled)
             Assert.Equal(30 * 60 * 1000, tray.Timer1.Interval)
             tray.Timer1.Stop()

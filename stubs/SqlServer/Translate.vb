@@ -16,15 +16,34 @@ Friend Module Translate
         ' A date written into the SQL text is read month first, as SQL Server's default language does.
         s = Regex.Replace(s, "'(\d{1,2})/(\d{1,2})/(\d{4})'", "'$3-$1-$2'")
         ' SQL Server turns the text of "CASE WHEN IsInt(x) = 1 THEN x ELSE 0" into a number by itself.
-        s = Regex.Replace(s, "((?:IsInt|ISNUMERIC)\s*\(\s*([\w\.]+)\s*\)\s*=\s*1\s+THEN\s+)\2\b", "$1CAST($2 AS INT)", Options)
+        s = Regex.Replace(s, "((?:IsInt|ISNUMERIC)\s*\(\s*(CAST\((?:[^()]|\([^()]*\))*\)|[\w\.]+)\s*\)\s*=\s*1\s+THEN\s+)\2(?!\w)", "$1CAST($2 AS INT)", Options)
+        ' SQL Server reads '' as 0 beside a number: Evraro's codes (..._CODE) are numbers.
+        s = Regex.Replace(s, "\b(\w+_CODE)\s*<>\s*''", "$1 <> 0", Options)
         s = Regex.Replace(s, "\bDATENAME\s*\(\s*MONTH\s*,", "DATENAME_MONTH(", Options)
         s = Regex.Replace(s, "\bDATEDIFF\s*\(\s*DAY\s*,", "DATEDIFF_DAY(", Options)
         ' SQL Server reads "2025ORDER BY" as a number and a keyword; PostgreSQL needs the space.
         s = Regex.Replace(s, "'[^']*'|\b\d+(?=[A-Za-z_])", Function(m) If(m.Value.StartsWith("'"), m.Value, m.Value & " "))
+        s = UnionOrderBy(s)
         ' ALTER VIEW replaces the view whatever its columns were.
         Dim alter = Regex.Match(s, "^\s*ALTER\s+VIEW\s+([\w\.]+)", Options)
         If alter.Success Then s = "DROP VIEW IF EXISTS " & alter.Groups(1).Value & "; CREATE VIEW" & s.Substring(alter.Index + alter.Length - alter.Groups(1).Length - 1)
         Return s.Trim()
+    End Function
+
+    ''' <summary>
+    ''' SQL Server lets the ORDER BY of a UNION name a column of the first SELECT by its own name when
+    ''' that SELECT gives it another; PostgreSQL knows only the new name.
+    ''' </summary>
+    Private Function UnionOrderBy(s As String) As String
+        Dim order = Regex.Match(s, "\bORDER\s+BY\s+([\w\s,\.]+)$", Options)
+        If Not order.Success OrElse Not Regex.IsMatch(s, "\bUNION\b", Options) Then Return s
+        Dim first = Regex.Match(s, "^\s*SELECT\s+(.*?)\bFROM\b", Options Or RegexOptions.Singleline).Groups(1).Value
+        Dim names As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        For Each m As Match In Regex.Matches(first, "(?:^|,)\s*(\w+)\s+AS\s+(\w+)\s*(?=,|$)", Options)
+            names(m.Groups(1).Value) = m.Groups(2).Value
+        Next
+        Dim list = Regex.Replace(order.Groups(1).Value, "\b\w+\b", Function(m) If(names.ContainsKey(m.Value), names(m.Value), m.Value))
+        Return s.Substring(0, order.Groups(1).Index) & list
     End Function
 
     ''' <summary>CONVERT(type, expression) becomes CAST(expression AS type), the expression up to its closing parenthesis.</summary>
