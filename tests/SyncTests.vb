@@ -33,8 +33,9 @@ Public Class SyncTests
         Assert.Equal("9450.000", bill("BLS")("NA").ToString())
         Assert.Equal("9450.000", bill("OUTSTANDING")("TBL").ToString())
         Assert.Contains("DIESEL", Report(folder, "SLIP").ToString())
-        For Each name In {"DET", "MST", "ITLEDGER", "SERIES", "TIME"}
-            Assert.NotEmpty(Report(folder, name))
+        For Each name In {"DET", "MST", "ITLEDGER", "SERIES", "TIME", "SLOD", "CHLTRN", "PBLS", "PDET", "MILL", "JOBWORK", "STFN", "PYEN", "LEDGER",
+                          "PURCHASEOUTSTANDING", "PROFITLOSS", "BALANCESHEET", "DASHBOARDDATA", "TRNS"}
+            Assert.True(Report(folder, name).Count > 0, name)
         Next
         Assert.True(File.Exists(Path.Combine(folder, ".htaccess")))
         Dim received = WaitForUpload(before)
@@ -60,8 +61,8 @@ Public Class SyncTests
     <Fact>
     Public Sub AgencySyncWritesTheAgencyReports()
         Dim folder = Sync("Agency")
-        For Each name In {"AGCYBLS", "AGCYDET", "AGCYMST", "AGCYPCORDER", "COMPMST", "SERIES", "TIME"}
-            Assert.True(File.Exists(Path.Combine(folder, name & ".json")), name)
+        For Each name In {"AGCYBLS", "AGCYDET", "AGCYMST", "AGCYPCORDER", "AGCYOUTSTANDING", "AGCYCOMM", "AGCYLEDGER", "AGCYBILLREC", "COMPMST", "SERIES", "TIME"}
+            Assert.True(Report(folder, name).Count > 0, name)
         Next
         Assert.DoesNotContain(vbLf & "BLS -> Json File Created Sucessfully.", allSucess)
     End Sub
