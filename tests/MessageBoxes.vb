@@ -20,3 +20,20 @@ Friend Module MessageBoxes
         Return texts
     End Function
 End Module
+
+''' <summary>Answers the file dialog that code opens with a file, and its message boxes as Answered does.</summary>
+Friend Module FileDialogs
+    Friend Function AnsweredWithFile(fileName As String, action As Action) As List(Of String)
+        Using timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick, Sub()
+                                       For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "DialogForm").ToList()
+                                           timer.Stop()
+                                           dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.Text = "").Text = fileName
+                                           dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                                       Next
+                                   End Sub
+            timer.Start()
+            Return Answered(action)
+        End Using
+    End Function
+End Module
