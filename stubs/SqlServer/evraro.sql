@@ -281,7 +281,9 @@ CREATE TABLE I_MILL_CH (CO_PATH varchar(100), ENT_NO int, CHLN_NO int, NCCHLN_NO
   numeric(18,3), PENDING varchar(1));
 CREATE TABLE I_MILL_DT (LIKE I_MILL_GP);
 -- The views name one table's columns under several aliases: every bill, entry and ledger table takes
--- every column that any of them is read with.
+-- every column that any of them is read with. Those that a query reads beside another table's
+-- columns without a prefix keep only their own (the agency bill receipts read T_AGENCY_CASH_MN's
+-- COMMI_AMT and AMT_1 to AMT_7 beside T_AGENCY_CASH_RPD).
 DO $$ DECLARE t record; c record; BEGIN
   FOR t IN SELECT table_name FROM information_schema.tables WHERE table_schema = 'public' AND table_type = 'BASE TABLE'
     AND table_name ~ '^(t|i)_' AND table_name NOT IN ('i_mill_it', 'i_mill_ch', 't_agency_cash_rpd', 'i_sl_challan', 'i_sl_ch_it', 't_sales', 't_sl_item', 't_trandata',
