@@ -63,7 +63,7 @@ Public Class frmMain
 
     End Sub
     Private Sub btn_chk_online_server_Click(sender As Object, e As EventArgs) Handles btn_chk_online_server.Click
-        If Not txt_gst.Text = "" And Not txt_mono.Text = "" And Not txt_password.Text = "" Then
+        If Not txt_gst.Text = "" And Not txt_mono.Text = "" And Not txtpass.Text = "" Then
             Dim httpBack = SendRequestToServer(txt_gst.Text, txt_mono.Text, txtpass.Text)
 
             ' Any reply containing "error" anywhere counts as a failure. Every other reply must
@@ -159,6 +159,11 @@ Public Class frmMain
             File.WriteAllText(Application.StartupPath & "/ApplicationData//Assistant.Json", Newtonsoft.Json.JsonConvert.SerializeObject(deserializedAssistDetails, Newtonsoft.Json.Formatting.Indented))
             MsgBox("Record Save Sucessfully..", MsgBoxStyle.Information)
             Me.Refresh()
+            ' The sync reaches Evraro with the login just saved, as FrmAssist.Load sets it from Assistant.Json.
+            server = deserializedAssistDetails.servername
+            dbname = deserializedAssistDetails.dbname
+            user = deserializedAssistDetails.username
+            pass = deserializedAssistDetails.password
             Dim syncForm As New FormSync(True, "")
             ' ShowDialog blocks this handler until the sync window is closed.
             syncForm.ShowDialog()

@@ -35,12 +35,15 @@ Public Class SettingsTests
         End Using
     End Sub
 
+    ''' <summary>Check Details Online with the user's details; the Evraro server's password stays empty.</summary>
     <Fact>
-    Public Sub CheckDetailsOnlineWritesUserDetails()
+    Public Sub CheckDetailsOnlineWritesUserDetailsAndAWrongPasswordWritesNone()
         Using form = Settings()
             form.txt_gst.Text = "24AAACT1234F1Z5"
             form.txt_mono.Text = "9825000001"
-            form.txt_password.Text = "secret"
+            form.txtpass.Text = "wrong"
+            Assert.StartsWith("Problem In Server Configuration..", Answered(Sub() form.btn_chk_online_server.PerformClick()).Single())
+            Assert.False(File.Exists(Path.Combine(data, "UserDetails.Json")))
             form.txtpass.Text = "textile123"
             Try
                 Assert.Contains("File Sucessfully Created.", Answered(Sub() form.btn_chk_online_server.PerformClick()).Single())
@@ -62,24 +65,32 @@ Public Class SettingsTests
         End Using
     End Sub
 
+    ''' <summary>A first run: no ApplicationData and no Evraro login yet; Check Details Online, then Save Data.</summary>
     <Fact>
-    Public Sub SaveDataWritesAssistantJsonAndRunsTheSync()
-        SyncTests.SignIn("Textile", SqlTests.SqlStandIn)
+    Public Sub SaveDataOnAFirstRunSyncsWithTheDetailsJustSaved()
+        If Directory.Exists(data) Then Directory.Delete(data, True)
+        server = Nothing : dbname = Nothing : user = Nothing : pass = Nothing
+        Dim before = Directory.GetDirectories(SyncTests.Uploads).Length
         Using form = Settings()
             form.txt_gst.Text = "24AAACT1234F1Z5"
             form.txt_mono.Text = "9825000001"
             form.txtpass.Text = "textile123"
+            Answered(Sub() form.btn_chk_online_server.PerformClick())
             form.txt_server_name.Text = SqlTests.SqlStandIn
             form.txt_db_name.Text = "EVRARO"
             form.txt_user_name.Text = "sa"
             form.txt_password.Text = "secret"
+            form.Checkloadjsmviews.Checked = True
             Try
                 Assert.Equal({"Record Save Sucessfully.."}, Answered(Sub() form.Button2.PerformClick()))
                 Dim saved = serializer.Deserialize(Of AssistHelp)(File.ReadAllText(Path.Combine(data, "Assistant.Json")))
                 Assert.Equal({SqlTests.SqlStandIn, "EVRARO", "textile123"}, {saved.servername, saved.dbname, saved.pass})
-                Assert.Contains("COMP MAST -> Json File Created Sucessfully.", allSucess)
+                Assert.Contains("KRISHNA TRADERS", File.ReadAllText(Path.Combine(data, ccc_from_year, "Json", "BLS.json")))
+                SyncTests.WaitForUpload(before)
             Finally
+                form.Checkloadjsmviews.Checked = False
                 File.Delete(Path.Combine(data, "Assistant.Json"))
+                File.Delete(Path.Combine(data, "UserDetails.Json"))
             End Try
         End Using
     End Sub
