@@ -11,6 +11,8 @@ Partial Public Class FormSync
     ''' <summary>
     ''' Sets the current and last financial years and the report end date, picks the year in the
     ''' combo (whose handler sets the folder and labels) and, in AutoSync mode, starts the sync.
+    ''' The reports read the year in ccc_from_year: a sync of the Last year reads the last
+    ''' financial year, and the current year is set back when the sync ends.
     ''' </summary>
     Private Sub FormSync_Load(sender As Object, e As EventArgs) Handles Me.Load
         ccc_from_year = GetFinancialYear(Format(Now, "dd/MM/yyyy")).Substring(0, 4)
@@ -19,11 +21,16 @@ Partial Public Class FormSync
         txt_client_Id.Text = EvraroId
         bgw.WorkerReportsProgress = True
         cmb_final_year.SelectedItem = If(SlYear = "", "Recent", "Last")
-        If AutoSync Then bgw.RunWorkerAsync()
+        If AutoSync Then RunSync()
+    End Sub
+
+    Private Sub RunSync()
+        If SelectedComboboxValue <> "Recent" Then ccc_from_year = ccc_last_year
+        bgw.RunWorkerAsync()
     End Sub
 
     Private Sub Btn_Sync_Click(sender As Object, e As EventArgs) Handles Btn_Sync.Click
-        If Not bgw.IsBusy Then bgw.RunWorkerAsync()
+        If Not bgw.IsBusy Then RunSync()
     End Sub
 
     ''' <summary>
@@ -40,6 +47,7 @@ Partial Public Class FormSync
     End Sub
 
     Private Sub bgw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgw.RunWorkerCompleted
+        ccc_from_year = GetFinancialYear(Format(Now, "dd/MM/yyyy")).Substring(0, 4)
         Lbl_Progress.Text = "Data Sync Sucessfully.."
         FrmAssist.NotifyIcon1.BalloonTipText = "App/Server Assist.."
         FrmAssist.NotifyIcon1.Text = "Online Server Assist.." + vbNewLine + "Data Updated Sucessfully.."
@@ -94,8 +102,6 @@ Partial Public Class FormSync
     '#########################   AGCY ORDER STATUS REPORT       ############################
     Public Function AGCYORDSTAT_GetViewAndCrateJsonFile() As Boolean
         Try
-            ' ReportProgress throws InvalidOperationException unless WorkerReportsProgress is set
-            ' on bgw, and here that lands in the Catch and returns False.
             Me.bgw.ReportProgress(1)
             Lbl_Progress.BeginInvoke(New Action(Sub()
                                                     Lbl_Progress.Text = "Checking Data For :- AGCY ORDER STATUS Report"

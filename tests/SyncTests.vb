@@ -3,19 +3,22 @@
 ''' </summary>
 Public Class SyncTests
 
-    ''' <summary>Runs one sync as the tray's "Start Sync Current Year" does, with Settings' views marker.</summary>
-    Private Shared Function Sync(userType As String, Optional withViews As Boolean = True) As String
+    ''' <summary>
+    ''' Runs one sync as the tray's "Start Sync Current Year" (or, with year 1, "Start Sync Last Year")
+    ''' does, with Settings' views marker, and gives the year's folder.
+    ''' </summary>
+    Private Shared Function Sync(userType As String, Optional withViews As Boolean = True, Optional year As String = "") As String
         SignIn(userType, SqlTests.SqlStandIn)
         Dim marker = Path.Combine(Application.StartupPath, "LoadViewsFromEvraro.set")
         If withViews Then File.WriteAllText(marker, "")
         Try
-            Using form As New FormSync(True, "")
+            Using form As New FormSync(True, year)
                 form.ShowDialog()
             End Using
         Finally
             File.Delete(marker)
         End Try
-        Return Path.Combine(Application.StartupPath, "ApplicationData", ccc_from_year, "Json")
+        Return Path.Combine(Application.StartupPath, "ApplicationData", If(year = "", ccc_from_year, ccc_last_year), "Json")
     End Function
 
     Private Shared Function Report(folder As String, name As String) As Newtonsoft.Json.Linq.JArray
@@ -43,6 +46,19 @@ Public Class SyncTests
         Dim fields = Newtonsoft.Json.Linq.JObject.Parse(File.ReadAllText(Path.Combine(received, "fields.json")))
         Assert.Equal(ccc_from_year.Substring(2) & (CInt(ccc_from_year.Substring(2)) + 1), fields("year").ToString())
         Assert.Equal("CURRENT_YEAR", fields("FILE_NAME").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub LastYearSyncReadsTheLastYearsSaleAndUploadsItAsTheLastYear()
+        Dim before = Directory.GetDirectories(Uploads).Length
+        Dim folder = Sync("Textile", year:="1")
+        Dim bills = Report(folder, "BLS").SelectMany(Function(p) p("billDetails")).Select(Function(b) b("BLL").ToString()).ToArray()
+        Assert.Equal({"7"}, bills)
+        Dim fields = Newtonsoft.Json.Linq.JObject.Parse(File.ReadAllText(Path.Combine(WaitForUpload(before), "fields.json")))
+        Assert.Equal(ccc_last_year.Substring(2) & ccc_from_year.Substring(2), fields("year").ToString())
+        Assert.Equal("LAST_YEAR", fields("FILE_NAME").ToString())
+        ' An export after the sync finds the current year's company.
+        Assert.Equal(GetFinancialYear(Format(Now, "dd/MM/yyyy")).Substring(0, 4), ccc_from_year)
     End Sub
 
     <Fact>

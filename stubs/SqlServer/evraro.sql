@@ -1,7 +1,7 @@
 -- Part of the SQL Server stand-in: the Evraro host database in its plainest working form, for
 -- PostgreSQL (load it into the database evraro). The functions and the operator give the T-SQL
--- forms that Translate.vb does not rewrite; the tables and views are the ones Assist.exe's SQL reads
--- or writes, with sample rows of two companies of one financial year.
+-- forms that Translate.vb does not rewrite; the tables and views are the ones AppAssist.exe's SQL reads
+-- or writes, with sample rows of two companies of one financial year and one sale of the year before.
 CREATE OPERATOR + (LEFTARG = text, RIGHTARG = text, FUNCTION = textcat);
 -- SQL Server turns text into dates and numbers where a column needs them, and reads dates day first.
 CREATE CAST (text AS date) WITH INOUT AS ASSIGNMENT;
@@ -519,3 +519,19 @@ CREATE VIEW APP_VW_DASHBOARD AS SELECT Z.FROM_YEAR_INT, A.CO_PATH, B.AC_NAME AS 
     UNION ALL SELECT CO_PATH, TR_CODE, 'PURCHASE', SUM(NET_TOT) FROM T_PURCHASE GROUP BY CO_PATH, TR_CODE
     UNION ALL SELECT CO_PATH, TR_CODE, 'CASH', SUM(REC_AMT) FROM T_CASH_MN GROUP BY CO_PATH, TR_CODE) A
   JOIN J_COMPANY Z ON A.CO_PATH = Z.CO_PATH JOIN MST_AC_MAST B ON A.CO_PATH = B.CO_PATH AND A.TR_CODE = B.AC_CODE;
+
+-- Evraro keeps one company folder a financial year: the last year's folder of ANAND SYNTHETICS, with
+-- its own CO_PATH and dates, A01's masters, and one sale (bill 7), for a sync of the Last year.
+INSERT INTO J_COMPANY (CO_PATH, CO_CODE, CO_NAME, CO_SHORT, FROM_YEAR_INT, FROM_DATE, TO_DATE, FROM_YEAR, CO_NW_GST_NO, CO_STATE_CODE)
+  SELECT 'A00', CO_CODE, CO_NAME, CO_SHORT, FROM_YEAR_INT - 1, make_date(FROM_YEAR_INT - 1, 4, 1), FROM_DATE - 1,
+    (FROM_YEAR_INT - 1) || '-' || FROM_YEAR_INT, CO_NW_GST_NO, CO_STATE_CODE FROM J_COMPANY WHERE CO_PATH = 'A01';
+DO $$ DECLARE t text; BEGIN
+  FOREACH t IN ARRAY ARRAY['mst_ac_mast', 'mst_ac_main_mast', 'mst_station', 'mst_tr_port', 'mst_type'] LOOP
+    EXECUTE format('CREATE TEMP TABLE c AS SELECT * FROM %I WHERE CO_PATH = ''A01''; UPDATE c SET CO_PATH = ''A00''; INSERT INTO %I SELECT * FROM c; DROP TABLE c', t, t);
+  END LOOP; END $$;
+INSERT INTO T_SALES (CO_PATH, CO_CODE, ENT_NO, TR_CODE, BILL_NO, NCBILL_NO, BILL_DATE, AC_CODE, DL_CODE, BR_CODE, ST_CODE, TRNS_CODE, TY_CODE,
+  TO_PCS, TO_QTY, SUB_TOT, TAXABLE_AMT, SGST_PER, CGST_PER, SGST_AMT, CGST_AMT, IGST_AMT, TCS_AMT, NET_TOT, T_ADD, T_LESS, LR_NO, LR_DATE, LOT_NO, REMARK_1)
+  SELECT 'A00', 1, 1, 1, 7, '7', FROM_DATE + 60, 101, 0, 201, 1, 1, 0, 10, 50, 4000, 4000, 2.5, 2.5, 100, 100, 0, 0, 4200, 0, 0, 'LR0', FROM_DATE + 60, '', ''
+  FROM J_COMPANY WHERE CO_PATH = 'A00';
+INSERT INTO T_SL_ITEM (CO_PATH, ENT_NO, SR_NO, TR_CODE, TR_TYPE, NCBILL_NO, BILL_DATE, ITEM_CODE, IT_PCS, IT_QTY, IT_RATE, IT_AMOUNT, HSN_CODE, IT_FLD)
+  SELECT 'A00', 1, 1, 1, 'SL', '7', FROM_DATE + 60, 12, 10, 50, 80, 4000, '5408', 0 FROM J_COMPANY WHERE CO_PATH = 'A00';
