@@ -28,9 +28,7 @@ Partial Public Class FormSync
     Public Function AGCYMST_GetViewAndCrateJsonFile() As Boolean
         Try
 
-            ' ReportProgress throws InvalidOperationException unless the worker has
-            ' WorkerReportsProgress set. The value passed is always 1, so the percentage argument
-            ' never changes between steps.
+            ' The value passed is always 1, so the percentage argument never changes between steps.
             bgw.ReportProgress(1)
             Dim table As DataTable
             ' These methods run on the worker's thread, so the label is only touched through

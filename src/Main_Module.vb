@@ -16,11 +16,11 @@ Imports System.Web.Script.Serialization
 ''' here.
 ''' </summary>
 Module Main_Module
-    ' The server addresses come from the appSettings of Assist.exe.config, with these defaults.
+    ' The server addresses come from the appSettings of AppAssist.exe.config, with these defaults.
     Public Api_Url As String = If(ConfigurationManager.AppSettings("Api_Url"), "https://apps.example/applogin/menualUpdateCDextraPath.php")
     Public ServerUrl As String = If(ConfigurationManager.AppSettings("ServerUrl"), "https://apps.example/applogin/")
 
-    Public ServerUserDataUrl As String = If(ConfigurationManager.AppSettings("ServerUserDataUrl"), "https://apps.example/applogin/UserData/")
+    Public ServerUserDataUrl As String = "https://apps.example/applogin/UserData/"
 
     Public serializer As JavaScriptSerializer = New JavaScriptSerializer()
     Public Json As String = Nothing

@@ -27,7 +27,7 @@ Public Class ExportTests
     End Function
 
     Private Shared Function ImportStatus(table As String, number As String) As String
-        Using con = MySqlConnFactory.Create("127.0.0.1", 3306, "onlineassist", "assist", "assist")
+        Using con = MySqlConnFactory.Create("127.0.0.1", 3306, "onlineassist_test", "assist", "assist")
             con.Open()
             Using command As New MySql.Data.MySqlClient.MySqlCommand("SELECT ImportStatus FROM " & table & " WHERE `Ord No` = @number", con)
                 command.Parameters.AddWithValue("@number", number)
@@ -37,9 +37,11 @@ Public Class ExportTests
     End Function
 
     <Fact>
-    Public Sub SlipEntryIsExportedAsAChallanAndAnUncheckedOneIsNot()
+    Public Sub SlipEntryIsExportedAsAChallanWithTheNextEntryNumberAndAnUncheckedOneIsNot()
+        Dim last = CInt(Evraro("SELECT MAX(ENT_NO) AS ENT_NO FROM I_SL_CHALLAN WHERE CO_PATH = 'A01'").Single()("ENT_NO"))
         Assert.Equal(2, Export("Slip Entry", "Slip No", "501").Count)
         Dim challan = Evraro("SELECT ENT_NO, AC_CODE, TRNS_CODE, NET_TOT FROM I_SL_CHALLAN WHERE NCCHLN_NO = '501'").Single()
+        Assert.Equal(last + 1, challan("ENT_NO"))
         Assert.Equal(101, challan("AC_CODE"))
         Assert.Equal(1, challan("TRNS_CODE"))
         Assert.Equal(9050D, CDec(challan("NET_TOT")))

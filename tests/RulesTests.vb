@@ -7,23 +7,13 @@ Imports Newtonsoft.Json.Linq
 Public Class RulesTests
 
     <Fact>
-    Public Sub EncryptThenDecryptGivesTheTextBack()
+    Public Sub EncryptThenDecryptGivesTheTextBackAndAChangedCipherFails()
         Dim cipher = CryptoHelper.Encrypt("select * from MST_AC_MAST")
         Assert.NotEqual("select * from MST_AC_MAST", cipher)
         Assert.Equal("select * from MST_AC_MAST", CryptoHelper.Decrypt(cipher))
-    End Sub
-
-    <Fact>
-    Public Sub DecryptOfTextMadeWithAnotherKeyFails()
-        Dim derive As New Security.Cryptography.Rfc2898DeriveBytes("another key", Text.Encoding.UTF8.GetBytes("another salt"), 10000)
-        Dim cipher As String
-        Using aes = Security.Cryptography.Aes.Create()
-            aes.Key = derive.GetBytes(32)
-            aes.IV = derive.GetBytes(16)
-            Dim plain = Text.Encoding.UTF8.GetBytes("select * from MST_AC_MAST")
-            cipher = Convert.ToBase64String(aes.CreateEncryptor().TransformFinalBlock(plain, 0, plain.Length))
-        End Using
-        Assert.ThrowsAny(Of Security.Cryptography.CryptographicException)(Function() CryptoHelper.Decrypt(cipher))
+        ' One character of the last block changed.
+        Dim changed = cipher.Substring(0, 40) & If(cipher(40) = "A"c, "B", "A") & cipher.Substring(41)
+        Assert.ThrowsAny(Of Security.Cryptography.CryptographicException)(Function() CryptoHelper.Decrypt(changed))
     End Sub
 
     <Fact>

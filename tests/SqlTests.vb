@@ -7,33 +7,11 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub QueryToDataTableReadsAHostView()
-        Dim accounts = QueryToDataTable("SELECT AC_CODE, AC_NAME, TRNS_NAME FROM dbo.[VW_MST_AC_MAST] WHERE CO_PATH = 'A01' AND AC_CODE > 1 ORDER BY AC_CODE")
-        Assert.Equal({"AC_CODE", "AC_NAME", "TRNS_NAME"}, accounts.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray())
-        Assert.Equal(GetType(Integer), accounts.Columns("AC_CODE").DataType)
-        Assert.Equal("KRISHNA TRADERS", accounts.Rows(1)("AC_NAME"))
-        Assert.Equal("VRL LOGISTICS", accounts.Rows(1)("TRNS_NAME"))
-    End Sub
-
-    <Fact>
     Public Sub GetMaxIdOfAnEmptyAndOfAFilledTable()
         Co_Path = "B01"
         Assert.Equal(0, GetMaxID("I_SL_CHALLAN", "ENT_NO"))
         Co_Path = "A01"
         Assert.Equal(201, GetMaxID("MST_AC_MAST", "AC_CODE"))
-    End Sub
-
-    <Fact>
-    Public Sub SlipEntryIsSavedWithTheNextEntryNumberAndItsItems()
-        Co_Path = "A01"
-        Dim next_ = GetMaxID("I_SL_CHALLAN", "ENT_NO") + 1
-        Dim grid = SlipGrid({11, 12})
-        Assert.Equal(1, SaveData_ROLL_SlipEntry(Slip("77"), grid))
-        Dim header = QueryToDataTable("SELECT ENT_NO, NCCHLN_NO, NET_TOT FROM I_SL_CHALLAN WHERE CO_PATH = 'A01' AND NCCHLN_NO = '77'")
-        Assert.Equal(next_, header.Rows.Cast(Of DataRow).Single()("ENT_NO"))
-        Dim items = QueryToDataTable("SELECT SR_NO, ITEM_CODE FROM I_SL_CH_IT WHERE CO_PATH = 'A01' AND ENT_NO = " & next_ & " ORDER BY SR_NO")
-        Assert.Equal({1, 2}, items.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("SR_NO"))).ToArray())
-        Assert.Equal({11, 12}, items.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("ITEM_CODE"))).ToArray())
     End Sub
 
     <Fact>

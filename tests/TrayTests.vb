@@ -47,7 +47,9 @@ Public Class TrayTests
         Using tray As New FrmAssist
             tray.MenuItem3.PerformClick()
         End Using
-        Assert.Contains("TargetPath=" & Application.StartupPath & "\AppAssist.exe", File.ReadAllLines(shortcut))
+        Dim target = Application.StartupPath & "\AppAssist.exe"
+        Assert.Contains("TargetPath=" & target, File.ReadAllLines(shortcut))
+        Assert.True(File.Exists(target), target)
         File.Delete(shortcut)
     End Sub
 

@@ -2,7 +2,7 @@
 ' speaks as much TDS 7.4 as Mono's System.Data.SqlClient needs (prelogin without encryption, login,
 ' SQL batches, sp_executesql, transactions and the key-info schema query of SqlCommandBuilder) and
 ' hands each statement on to the local PostgreSQL through Npgsql, after Translate.vb has turned the
-' T-SQL forms of Assist.exe's own SQL into PostgreSQL.
+' T-SQL forms of AppAssist.exe's own SQL into PostgreSQL.
 ' Usage: dotnet run -- [port]; SQL_USER and SQL_PASSWORD give the one login it takes (default sa,
 ' secret), PG_CONN the PostgreSQL connection string (default the evraro database of evraro.sql).
 Imports System.Net
@@ -286,7 +286,8 @@ Module Program
 
         Public Sub New(name As String, type As Type, rows As List(Of Object()), index As Integer)
             Me.Name = name
-            Me.Type = type
+            ' A date column goes as datetime, as SQL Server's date columns reach SqlClient as DateTime.
+            Me.Type = If(type Is GetType(DateOnly), GetType(DateTime), type)
             If type Is GetType(Decimal) Then
                 Scale = CByte(Math.Min(18, rows.Select(Function(r) If(TypeOf r(index) Is Decimal, CInt(CDec(r(index)).Scale), 0)).DefaultIfEmpty(2).Max()))
             End If
@@ -527,7 +528,7 @@ Module Program
                         If isNull Then
                             W.Write(CByte(0))
                         Else
-                            Dim t = CDate(v)
+                            Dim t = If(TypeOf v Is DateOnly, CType(v, DateOnly).ToDateTime(TimeOnly.MinValue), CDate(v))
                             W.Write(CByte(8))
                             W.Write(CInt((t.Date - New DateTime(1900, 1, 1)).TotalDays))
                             W.Write(CUInt(Math.Round(t.TimeOfDay.TotalMilliseconds * 3 / 10)))
@@ -536,7 +537,7 @@ Module Program
                         If isNull Then
                             W.Write(ULong.MaxValue)
                         Else
-                            Dim data = Encoding.Unicode.GetBytes(If(TypeOf v Is DateOnly, CType(v, DateOnly).ToString("yyyy-MM-dd"), Convert.ToString(v, Globalization.CultureInfo.InvariantCulture)))
+                            Dim data = Encoding.Unicode.GetBytes(Convert.ToString(v, Globalization.CultureInfo.InvariantCulture))
                             W.Write(CULng(data.Length))
                             If data.Length > 0 Then W.Write(data.Length) : W.Write(data)
                             W.Write(0)

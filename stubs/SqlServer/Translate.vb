@@ -1,4 +1,4 @@
-' Part of the SQL Server stand-in: turns the T-SQL forms that Assist.exe's own SQL uses into
+' Part of the SQL Server stand-in: turns the T-SQL forms that AppAssist.exe's own SQL uses into
 ' PostgreSQL, and PostgreSQL's errors and names back into SQL Server's. YEAR, MONTH, ISNUMERIC,
 ' IsInt, DATENAME_MONTH, DATEDIFF_DAY and + between strings are functions and an operator that
 ' evraro.sql creates.

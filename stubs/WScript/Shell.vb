@@ -1,4 +1,4 @@
-' Stand-in for Windows' WScript.Shell COM object, which Mono does not have. Assist.exe makes it with
+' Stand-in for Windows' WScript.Shell COM object, which Mono does not have. AppAssist.exe makes it with
 ' CreateObject("WScript.Shell"), found by its ProgId in this dll beside the exe. It holds only the
 ' members FrmAssist.CreateShortcutInStartUp calls; Save writes the shortcut as plain text lines.
 Imports System.Runtime.InteropServices

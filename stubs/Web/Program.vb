@@ -1,5 +1,5 @@
 ' Stand-in for the company's web server, for this machine only (127.0.0.1). It is not the real
-' server: it answers the pages Assist.exe calls, plainly.
+' server: it answers the pages AppAssist.exe calls, plainly.
 '   checkforuserregister.php  registration check against users.json (a sign-in service, kept plain)
 '   menualUpdateCDextraPath.php  saves each upload (the zip and its fields) under the uploads folder
 '   setStatusAsExported.php   sets ImportStatus of that entry in the online MariaDB database
