@@ -521,12 +521,13 @@ CREATE VIEW APP_VW_DASHBOARD AS SELECT Z.FROM_YEAR_INT, A.CO_PATH, B.AC_NAME AS 
   JOIN J_COMPANY Z ON A.CO_PATH = Z.CO_PATH JOIN MST_AC_MAST B ON A.CO_PATH = B.CO_PATH AND A.TR_CODE = B.AC_CODE;
 
 -- Evraro keeps one company folder a financial year: the last year's folder of ANAND SYNTHETICS, with
--- its own CO_PATH and dates, A01's masters, and one sale (bill 7), for a sync of the Last year.
+-- its own CO_PATH and dates, A01's masters, and one sale (bill 7) with its item and ledger row, for a
+-- sync of the Last year.
 INSERT INTO J_COMPANY (CO_PATH, CO_CODE, CO_NAME, CO_SHORT, FROM_YEAR_INT, FROM_DATE, TO_DATE, FROM_YEAR, CO_NW_GST_NO, CO_STATE_CODE)
   SELECT 'A00', CO_CODE, CO_NAME, CO_SHORT, FROM_YEAR_INT - 1, make_date(FROM_YEAR_INT - 1, 4, 1), FROM_DATE - 1,
     (FROM_YEAR_INT - 1) || '-' || FROM_YEAR_INT, CO_NW_GST_NO, CO_STATE_CODE FROM J_COMPANY WHERE CO_PATH = 'A01';
 DO $$ DECLARE t text; BEGIN
-  FOREACH t IN ARRAY ARRAY['mst_ac_mast', 'mst_ac_main_mast', 'mst_station', 'mst_tr_port', 'mst_type'] LOOP
+  FOREACH t IN ARRAY ARRAY['mst_ac_mast', 'mst_ac_main_mast', 'mst_station', 'mst_tr_port', 'mst_type', 'mst_it_mast', 'mst_itg_mast'] LOOP
     EXECUTE format('CREATE TEMP TABLE c AS SELECT * FROM %I WHERE CO_PATH = ''A01''; UPDATE c SET CO_PATH = ''A00''; INSERT INTO %I SELECT * FROM c; DROP TABLE c', t, t);
   END LOOP; END $$;
 INSERT INTO T_SALES (CO_PATH, CO_CODE, ENT_NO, TR_CODE, BILL_NO, NCBILL_NO, BILL_DATE, AC_CODE, DL_CODE, BR_CODE, ST_CODE, TRNS_CODE, TY_CODE,
@@ -535,3 +536,5 @@ INSERT INTO T_SALES (CO_PATH, CO_CODE, ENT_NO, TR_CODE, BILL_NO, NCBILL_NO, BILL
   FROM J_COMPANY WHERE CO_PATH = 'A00';
 INSERT INTO T_SL_ITEM (CO_PATH, ENT_NO, SR_NO, TR_CODE, TR_TYPE, NCBILL_NO, BILL_DATE, ITEM_CODE, IT_PCS, IT_QTY, IT_RATE, IT_AMOUNT, HSN_CODE, IT_FLD)
   SELECT 'A00', 1, 1, 1, 'SL', '7', FROM_DATE + 60, 12, 10, 50, 80, 4000, '5408', 0 FROM J_COMPANY WHERE CO_PATH = 'A00';
+INSERT INTO T_TRANDATA (CO_PATH, CO_CODE, ENT_NO, ENT_DATE, TR_TYPE, SR_NO, NCBILL_NO, TR_CODE, AC_CODE, DR_AMOUNT, CR_AMOUNT, SP_TYPE, PEND, BILL_NO)
+  SELECT 'A00', 1, 1, FROM_DATE + 60, 'SL', 0, '7', 1, 101, 4200, 0, '1SL', 'P', 7 FROM J_COMPANY WHERE CO_PATH = 'A00';
