@@ -12,9 +12,10 @@ Public Class CryptoHelper
         Dim derive As New Rfc2898DeriveBytes(EncryptionKey, Salt, 10000)
         Using aes As Aes = Aes.Create()
             aes.Key = derive.GetBytes(32) ' 256-bit key
-            aes.IV = derive.GetBytes(16)  ' Initialization Vector
+            aes.GenerateIV()              ' A new Initialization Vector each time, written before the cipher
 
             Using ms As New MemoryStream()
+                ms.Write(aes.IV, 0, 16)
                 Using cs As New CryptoStream(ms, aes.CreateEncryptor(), CryptoStreamMode.Write)
                     Dim plainBytes As Byte() = Encoding.UTF8.GetBytes(text)
                     cs.Write(plainBytes, 0, plainBytes.Length)
@@ -30,10 +31,10 @@ Public Class CryptoHelper
         Dim derive As New Rfc2898DeriveBytes(EncryptionKey, Salt, 10000)
         Using aes As Aes = Aes.Create()
             aes.Key = derive.GetBytes(32)
-            aes.IV = derive.GetBytes(16)
 
             Dim cipherBytes As Byte() = Convert.FromBase64String(cipherText)
-            Using ms As New MemoryStream(cipherBytes)
+            aes.IV = cipherBytes.Take(16).ToArray()
+            Using ms As New MemoryStream(cipherBytes, 16, cipherBytes.Length - 16)
                 Using cs As New CryptoStream(ms, aes.CreateDecryptor(), CryptoStreamMode.Read)
                     Using sr As New StreamReader(cs)
                         Return sr.ReadToEnd()

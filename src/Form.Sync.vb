@@ -119,10 +119,9 @@ Partial Public Class FormSync
         Dim objlist = New List(Of PDET)
         Dim CategoryID As String = Nothing
         For i As Integer = 0 To table.Rows.Count - 1 Step 1
-            ' A group starts whenever ENT changes from the previous row. COP, BLL, YR and TRC for
-            ' the header, and the keys for the detail lookup, are all taken from the first row of
-            ' that run.
-            If Not table.Rows(i)("ENT") = CategoryID Then
+            ' A group starts whenever ENT, TRC or COP changes from the previous row. BLL and YR for
+            ' the header are taken from the first row of that run.
+            If Not table.Rows(i)("ENT") & "|" & table.Rows(i)("TRC") & "|" & table.Rows(i)("COP") = CategoryID Then
                 Dim BillsAdd As New PDET With {
                                     .ENT = Convert.ToString(table.Rows(i)("ENT").ToString.Trim),
                                 .COP = Convert.ToString(table.Rows(i)("COP").ToString.Trim).ToString.Trim,
@@ -131,7 +130,7 @@ Partial Public Class FormSync
                                 .TRC = Convert.ToString(table.Rows(i)("TRC").ToString.Trim),
                                 .billDetails = PDET_GetBilllists(table.Rows(i)("ENT"), table.Rows(i)("COP"), table.Rows(i)("TRC"), table)
                              }
-                CategoryID = table.Rows(i)("ENT")
+                CategoryID = table.Rows(i)("ENT") & "|" & table.Rows(i)("TRC") & "|" & table.Rows(i)("COP")
                 objlist.Add(BillsAdd)
             End If
         Next
@@ -255,11 +254,11 @@ Partial Public Class FormSync
 
 #Region "SyncFILE5:SLoD - BillWise"
     ''' <summary>
-    ''' These sales order rows are filtered on the PRTY column, not PARTY.
+    ''' These sales order rows are filtered on the PRTY column, not PARTY, and on the order's ENT and COP.
     ''' </summary>
-    Function SLOD_GetBilllists(PARTY As String, dt As DataTable) As List(Of SLOD_BillDetail)
+    Function SLOD_GetBilllists(PARTY As String, ENT_NO As Integer, CO_PATH As String, dt As DataTable) As List(Of SLOD_BillDetail)
         Dim objlist = New List(Of SLOD_BillDetail)
-        Dim foundRows() = dt.Select("PRTY = '" & PARTY.ToString().Replace("'", "''") & "'")
+        Dim foundRows() = dt.Select("PRTY = '" & PARTY.ToString().Replace("'", "''") & "' AND ENT = '" & ENT_NO.ToString() & "' AND COP = '" & Replace(CO_PATH, "'", "''") & "'")
         For Each row In foundRows
             objlist.Add(New SLOD_BillDetail() With {
             .SR = Convert.ToInt32(row(3)),
@@ -282,19 +281,18 @@ Partial Public Class FormSync
         Dim objlist = New List(Of SLOD)
         Dim CategoryID As String = Nothing
         For i As Integer = 0 To table.Rows.Count - 1 Step 1
-            ' ENT, COP, DT, BLL and BRK in the header come only from the first row of each party
-            ' run. Detail rows from other entries of the same party are listed under that first
-            ' header.
-            If Not table.Rows(i)("PRTY") = CategoryID Then
+            ' Each order (ENT and COP) of a party gets its own header, from the first row of that
+            ' order, with that order's detail rows.
+            If Not table.Rows(i)("PRTY") & "|" & table.Rows(i)("ENT") & "|" & table.Rows(i)("COP") = CategoryID Then
                 Dim salesAdd As New SLOD With {.ENT = Convert.ToString(table.Rows(i)("ENT").ToString.Trim),
                                     .COP = Convert.ToString(table.Rows(i)("COP").ToString.Trim),
-                                    .DT = Convert.ToString(table.Rows(i)("DT").ToString.Trim).ToString.Substring(0, 10),
+                                    .DT = If(IsDBNull(table.Rows(i)("DT")), "", Format(table.Rows(i)("DT"), "dd/MM/yyyy")),
                                     .BLL = Convert.ToString(table.Rows(i)("BLL").ToString.Trim),
                                     .PRTY = Convert.ToString(table.Rows(i)("PRTY").ToString.Trim),
                                     .BRK = Convert.ToString(table.Rows(i)("BRK").ToString.Trim),
-                                .billDetails = SLOD_GetBilllists(table.Rows(i)("PRTY"), table)
+                                .billDetails = SLOD_GetBilllists(table.Rows(i)("PRTY"), table.Rows(i)("ENT"), table.Rows(i)("COP"), table)
                              }
-                CategoryID = table.Rows(i)("PRTY")
+                CategoryID = table.Rows(i)("PRTY") & "|" & table.Rows(i)("ENT") & "|" & table.Rows(i)("COP")
                 objlist.Add(salesAdd)
             End If
         Next

@@ -30,10 +30,11 @@ Partial Public Class FormSync
         If File.Exists(Main_Folder_Location & "\.htaccess") = False Then
             Dim sb As String = Nothing
             ' Lines are joined with vbLf only, giving Unix line endings for the web server.
-            ' The Files block further down denies direct requests for names ending in .json,
+            ' The rewrite rule, with the engine on, denies direct requests for zip, jpg and json
+            ' files, and the Files block further down denies names ending in .json again,
             ' so clients read the data through the PHP script instead. Options -Indexes stops
             ' the folder being listed.
-            sb = "RewriteRule \.(zip|jpg|json)$ - [F]"
+            sb = "RewriteEngine On" & vbLf & "RewriteRule \.(zip|jpg|json)$ - [F]"
             sb = sb & vbLf & "Options -Indexes"
             ' Chr(34) puts double quotes round the pattern, producing <Files ~ "\.json">,
             ' which matches file names by regular expression.
@@ -939,15 +940,15 @@ Partial Public Class FormSync
                                      ProgressBar2.Value = 100
                                  End Sub)
 
-        ' TIME.json holds a list with one entry built from the local clock. hh is the 12-hour
-        ' hour, and only id carries the tt AM/PM marker. For example, 14:05:09 appears as
-        ' "02:05:09 PM" in id and "02:05:09" in timeForUpdate. DateTime.Now is read twice, so
+        ' TIME.json holds a list with one entry built from the local clock. id has the 12-hour
+        ' hour with the tt AM/PM marker, timeForUpdate the 24-hour hour. For example, 14:05:09
+        ' appears as "02:05:09 PM" in id and "14:05:09" in timeForUpdate. DateTime.Now is read twice, so
         ' the two fields can differ by a second at a boundary. The ":" separator and tt follow
         ' the current culture.
         Dim TimeList As New List(Of TIME)
         Dim EachTime As New TIME With {
             .id = Convert.ToString(DateTime.Now.ToString("dd-MM-yyyy hh:mm:ss tt")),
-            .timeForUpdate = Convert.ToString(DateTime.Now.ToString("yyyy-MM-dd hh:mm:ss"))
+            .timeForUpdate = Convert.ToString(DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss"))
         }
         TimeList.Add(EachTime)
         ' This reassigns the shared Json field, replacing the last section's text.

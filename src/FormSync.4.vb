@@ -80,16 +80,16 @@ Partial Public Class FormSync
             Folder_Name = Main_Folder_Location
             Zip_Name = Application.StartupPath & "\ApplicationData\Latest.zip"
             ' Zip_Location is published before the archive is built, so it points at the path even
-            ' when creation fails.
+            ' when creation fails, and then Calling_Zip returns False.
             Main_Module.Zip_Location = Application.StartupPath & "\ApplicationData\Latest.zip" 'location of the file
 
             'Json File Zip Create
             Try
-                ' Errors here only show a message box. The function still returns True, so True
-                ' means the old archive was cleared, not that the new one exists.
+                ' Errors here show a message box and return False, so nothing is uploaded.
                 System.IO.Compression.ZipFile.CreateFromDirectory(Folder_Name, Zip_Name)
             Catch ex As Exception
                 MessageBox.Show("Some Error")
+                Return False
             End Try
 
             Return True
@@ -154,7 +154,7 @@ Partial Public Class FormSync
 
             rowdetail.SUP = Convert.ToString(table.Rows(i)("SUPPLIER").ToString.Trim)
             rowdetail.[ON] = Convert.ToString(table.Rows(i)("ORD_NO").ToString.Trim)
-            rowdetail.YR = Convert.ToString(table.Rows(i)("ORD_NO").ToString.Trim)
+            rowdetail.YR = Convert.ToString(table.Rows(i)("FROM_YEAR_INT").ToString.Trim)
 
             rowdetail.billDetails = AGCYORDSTAT_GetBilllists(i, table)
             JSONString.Add(rowdetail)

@@ -194,12 +194,11 @@ FROM_YEAR_INT = '" + ccc_from_year + "' AND BUYER <> '' ORDER BY BUYER,BILL_DATE
             ' Rows are not grouped, so a buyer with five bills appears five times in the output.
             If x = Id Then
 
-                ' Convert.ToDecimal throws on a DBNull discount, taxable, TCS or GST value, while
-                ' the Convert.ToString fields turn DBNull into an empty string. One null amount
-                ' makes the caller log the error and return False for the whole export.
+                ' A DBNull discount, taxable, TCS or GST value is sent as 0, while the
+                ' Convert.ToString fields turn DBNull into an empty string.
                 billDetails.Add(New EVRARO_AG_BLS_BillDetail() With {.COP = Convert.ToString(dt.Rows(x)("COP")),
 .ENT = Convert.ToString(dt.Rows(x)("ENT")), .YR = Convert.ToString(dt.Rows(x)("YR")), .SR = Convert.ToString(dt.Rows(x)("SRAL_NO")), .SUP = Convert.ToString(dt.Rows(x)("SUP")), .FRM = Convert.ToString(dt.Rows(x)("FRM")), .BLL = Convert.ToString(dt.Rows(x)("BLL")), .BA = Convert.ToString(dt.Rows(x)("BA")),
-.BB = Convert.ToString(dt.Rows(x)("BB")), .TRNS = Convert.ToString(dt.Rows(x)("TRNS")), .DT = Convert.ToString(dt.Rows(x)("DT")), .TRC = Convert.ToString(dt.Rows(x)("TRC")), .LRN = Convert.ToString(dt.Rows(x)("LRN")), .DIS = CStr(Convert.ToDecimal(dt.Rows(x)("DIS"))), .TXB = CStr(Convert.ToDecimal(dt.Rows(x)("TXB"))), .TCS = CStr(Convert.ToDecimal(dt.Rows(x)("TCS"))), .GST = CStr(Convert.ToDecimal(dt.Rows(x)("GST"))), .LT = Convert.ToString(dt.Rows(x)("LT"))})
+.BB = Convert.ToString(dt.Rows(x)("BB")), .TRNS = Convert.ToString(dt.Rows(x)("TRNS")), .DT = Convert.ToString(dt.Rows(x)("DT")), .TRC = Convert.ToString(dt.Rows(x)("TRC")), .LRN = Convert.ToString(dt.Rows(x)("LRN")), .DIS = CStr(Convert.ToDecimal(If(IsDBNull(dt.Rows(x)("DIS")), 0, dt.Rows(x)("DIS")))), .TXB = CStr(Convert.ToDecimal(If(IsDBNull(dt.Rows(x)("TXB")), 0, dt.Rows(x)("TXB")))), .TCS = CStr(Convert.ToDecimal(If(IsDBNull(dt.Rows(x)("TCS")), 0, dt.Rows(x)("TCS")))), .GST = CStr(Convert.ToDecimal(If(IsDBNull(dt.Rows(x)("GST")), 0, dt.Rows(x)("GST")))), .LT = Convert.ToString(dt.Rows(x)("LT"))})
             End If
         Next x
 
@@ -313,7 +312,7 @@ INNER JOIN J_COMPANY J ON A.CO_PATH = J.CO_PATH WHERE J.FROM_YEAR_INT=" + ccc_fr
                                                 End Sub))
 
         Catch ex As Exception
-
+            writeError("Textile - QUL - " & ex.Message)
             Return False
         End Try
 

@@ -227,7 +227,7 @@ Partial Public Class FormSync
             ' Uniqueness is checked against the whole list, so these rows need not be sorted. The
             ' first row of a party wins, and only its TN decides which bills that entry carries. A
             ' details list is still built for every later row of the party and then discarded.
-            If Not O_List.Any(Function(c) c.PARTY = io) Then
+            If Not O_List.Any(Function(c) c.PARTY = io.Trim) Then
                 O_List.Add(_O_ListView)
             End If
 

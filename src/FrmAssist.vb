@@ -49,6 +49,7 @@ Partial Public Class FrmAssist
         If AlreadyRunning() = True Then
             NotifyIcon1.Visible = False
             Application.ExitThread()
+            Exit Sub
         End If
         Dim UserId As Integer
         Try
@@ -159,7 +160,9 @@ Partial Public Class FrmAssist
                 Timer1.Enabled = True
                 Timer1.Start()
             Catch ex As Exception
-                ' Three hours, the same 10,800,000 ms as the 180-minute default.
+                ' Three hours, the same 10,800,000 ms as the 180-minute default, which the tick
+                ' then compares against.
+                IntervalMinutes = "180"
                 Timer1.Interval = 3 * 60 * 60 * 1000
                 Timer1.Enabled = True
                 Timer1.Start()
@@ -201,8 +204,15 @@ Partial Public Class FrmAssist
             Dim x As String
             x = InputBox("Enter Interval Minutes", "Enter Minutes", "180")
             MenuItem4.Text = "Enter Interval In " + x + " Minutes"
-            ' The entered text is stored as is and becomes IntervalMinutes only at the next load.
+            ' The entered text is stored as is and becomes IntervalMinutes now, as at the next load.
             File.WriteAllText(Application.StartupPath & "\EnableInterval.txt", x)
+            Try
+                IntervalMinutes = x
+                Timer1.Interval = (IntervalMinutes * 60 * 1000)
+            Catch ex As Exception
+                IntervalMinutes = "180"
+                Timer1.Interval = 3 * 60 * 60 * 1000
+            End Try
             NotifyIcon1.BalloonTipText = "EnAbled Interval"
             Timer1.Enabled = True
             Timer1.Start()
@@ -289,8 +299,7 @@ Partial Public Class FrmAssist
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Try
             ' Only a tick whose Interval equals IntervalMinutes in milliseconds opens a sync, e.g.
-            ' 180 gives 10,800,000. The designer's 1 ms Interval, still in place when the timer is
-            ' started from the menu before a restart, never matches.
+            ' 180 gives 10,800,000. The designer's 1 ms Interval never matches.
             If Timer1.Interval = (IntervalMinutes * 60 * 1000) Then
                 Dim entrymain = New FormSync(True, "")
                 ' Show, not ShowDialog, so the tick returns and later ticks can open further sync

@@ -1041,20 +1041,22 @@ Module Main_Module
             sqlDa = New SqlDataAdapter(vcmd)
             SqlCB = New SqlCommandBuilder(sqlDa)
 
-            sqlDa.Update(P_Dt_Detail_Table)
+            ' A sale with no item rows has no detail table, and one with a zero net total no
+            ' ledger table; those are left out.
+            If P_Dt_Detail_Table IsNot Nothing Then sqlDa.Update(P_Dt_Detail_Table)
 
             vcmd.CommandType = CommandType.Text
             vcmd.CommandText = "select * from " & TABLE_TRAN_DATa & ""
             sqlDa = New SqlDataAdapter(vcmd)
             SqlCB = New SqlCommandBuilder(sqlDa)
-            sqlDa.Update(P_Dt_TranData_Table)
+            If P_Dt_TranData_Table IsNot Nothing Then sqlDa.Update(P_Dt_TranData_Table)
 
 
             ' Each sales item that carries a nonzero xx_ent_no points at a challan item row
             ' (ent_no, sr_no) under the current Co_Path. That row's stock_cp is set from 'P' to
             ' 'C' inside the same transaction, so the invoice and the challan status commit or
             ' roll back together.
-            For ik As Integer = 0 To P_Dt_Detail_Table.Rows.Count - 1
+            For ik As Integer = 0 To If(P_Dt_Detail_Table Is Nothing, -1, P_Dt_Detail_Table.Rows.Count - 1)
                 If Val(P_Dt_Detail_Table.Rows(ik).Item("xx_ent_no").ToString) <> 0 Then
                     sSql = "UPDATE I_SL_CH_IT set stock_cp='C' where CO_PATH = @co_path and ent_no=" & Val(P_Dt_Detail_Table.Rows(ik).Item("xx_ent_no").ToString) & " and sr_no= " & Val(P_Dt_Detail_Table.Rows(ik).Item("xx_sr_no").ToString)
                     vcmd.CommandText = sSql & ""
@@ -1373,8 +1375,8 @@ Module Main_Module
     ''' "nullify" becomes "ify".
     ''' </summary>
     Public Function rEsc(ByVal obj As Object) As String
-        Return obj.ToString.Replace("\'", "").Replace("\", "").Replace("\0", "").Replace("\a", "").Replace("\b", "").Replace("\f", "").Replace("\n",
-                                                                                                                                               "").Replace("\r", "").Replace("\t", "").Replace("\v", "").Replace("null", "").Trim
+        Return obj.ToString.Replace("\'", "").Replace("\0", "").Replace("\a", "").Replace("\b", "").Replace("\f", "").Replace("\n",
+                                                                                                                                               "").Replace("\r", "").Replace("\t", "").Replace("\v", "").Replace("\", "").Replace("null", "").Trim
 
 
     End Function

@@ -77,6 +77,9 @@ Partial Public Class Online_Data_Import_Export
                     If dt.Rows.Count > 0 Then
                         Co_Path = dt.Rows(0).Item("CO_PATH").ToString
                         Co_Code = dt.Rows(0).Item("CO_CODE").ToString
+                    Else
+                        MsgBox("Try Again")
+                        Exit Sub
                     End If
 
                     dt = Nothing
@@ -295,6 +298,7 @@ Partial Public Class Online_Data_Import_Export
 
                 Dim Itbale As String
 
+                Dim allSaved As Boolean = True
                 For Each R As DataGridViewRow In DataGridView1.Rows
                     If R.IsNewRow Then Continue For
 
@@ -335,7 +339,10 @@ Partial Public Class Online_Data_Import_Export
                         Co_Gst_No = dt.Rows(0).Item("CO_NW_GST_NO").ToString
                         Co_Path = dt.Rows(0).Item("CO_PATH").ToString
                         Co_Code = dt.Rows(0).Item("CO_CODE").ToString
-
+                    Else
+                        MsgBox("SomeThing Went Wrong In Bill No." & getOrderno)
+                        allSaved = False
+                        Continue For
                     End If
 
 
@@ -471,9 +478,9 @@ Partial Public Class Online_Data_Import_Export
                         SLSV.T_TO_KGS = qtyN
                     End If
                     SLSV.T_TO_QTY1 = 0
-                    SLSV.T_SGST_AMT = B1
-                    SLSV.T_CGST_AMT = D
-                    SLSV.T_IGST_AMT = F
+                    SLSV.T_SGST_AMT = B1 * allProducts.Count
+                    SLSV.T_CGST_AMT = D * allProducts.Count
+                    SLSV.T_IGST_AMT = F * allProducts.Count
                     SLSV.T_CESS_AMT = 0
                     SLSV.T_TCS_PER = 0
                     SLSV.T_TCS_AMT = 0
@@ -502,7 +509,7 @@ Partial Public Class Online_Data_Import_Export
                     SLSV.T_DL_NAME = ""
                     SLSV.T_TDS_PER = 0
                     SLSV.T_TDS_AMT = 0
-                    SLSV.T_BOOK_NAME = combobook.SelectedText
+                    SLSV.T_BOOK_NAME = combobook.Text
                     Dim time = DateTime.Now
                     SLSV.T_CREATED_BY = mono.ToString.Trim
                     SLSV.T_CREATED_TIME = time.ToString
@@ -572,13 +579,13 @@ Partial Public Class Online_Data_Import_Export
                         If Co_State_Code = gstatecode Then
 
                             Dgv1("col_sgst_p", u).Value = a
-                            Dgv1("col_sgst_a", u).Value = product.lossProfit * getGstPer / 100
+                            Dgv1("col_sgst_a", u).Value = product.lossProfit * a / 100
                             Dgv1("col_cgst_p", u).Value = C
-                            Dgv1("col_cgst_a", u).Value = product.lossProfit * getGstPer / 100
+                            Dgv1("col_cgst_a", u).Value = product.lossProfit * C / 100
                             Dgv1("col_igst_p", u).Value = 0
                             Dgv1("col_igst_a", u).Value = 0
                             Dgv1("col_tot_gst_p", u).Value = a + C
-                            Dgv1("col_tot_gst_a", u).Value = product.lossProfit * getGstPer / 100 * 2
+                            Dgv1("col_tot_gst_a", u).Value = product.lossProfit * getGstPer / 100
                         Else
                             Dgv1("col_sgst_p", u).Value = 0
                             Dgv1("col_sgst_a", u).Value = 0
@@ -601,6 +608,7 @@ Partial Public Class Online_Data_Import_Export
                     SLSV = Nothing
                     If save = 0 Then
                         MsgBox("SomeThing Went Wrong In Bill No." & getOrderno)
+                        allSaved = False
                     Else
                         'If save then update status to exported
                         Dim request As HttpWebRequest = WebRequest.Create(If(ConfigurationManager.AppSettings("SetStatusUrl"), "https://apps.service.example/applogin/setStatusAsExported.php"))
@@ -621,6 +629,7 @@ Partial Public Class Online_Data_Import_Export
 
                             Dim response As HttpWebResponse = request.GetResponse()
                             Dim myJsonresponse As String = New StreamReader(response.GetResponseStream()).ReadToEnd()
+                            response.Close()
 
                             ' Parse the JSON response
                             Dim statusResponse As JObject = JObject.Parse(myJsonresponse)
@@ -629,14 +638,14 @@ Partial Public Class Online_Data_Import_Export
                             If status = "success" Then
                                 Console.WriteLine("success")
                             Else
-                                Console.WriteLine("Data ImportStatus Not Changed.")
+                                MsgBox("Data ImportStatus Not Changed.")
                             End If
                         Catch ex As Exception
                             MsgBox(ex.Message & ex.StackTrace)
                         End Try
                     End If
                 Next
-                MsgBox("Data Updated Sucessfully.", vbInformation)
+                If allSaved Then MsgBox("Data Updated Sucessfully.", vbInformation)
 
                 'DGV1 FILLED WITH DATA SELECTED FROM ONLINE DGV
                 'GET THE CO_PATH (CO_CODE) AND SAVE TO SOFTWARE SELECTED/SPECIFIC COMPANY
@@ -727,6 +736,7 @@ Partial Public Class Online_Data_Import_Export
 
                 Dim Itbale As String
 
+                Dim allSaved As Boolean = True
                 For Each R As DataGridViewRow In DataGridView1.Rows
                     If R.IsNewRow Then Continue For
 
@@ -766,6 +776,10 @@ Partial Public Class Online_Data_Import_Export
                         Co_Gst_No = dt.Rows(0).Item("CO_NW_GST_NO").ToString
                         Co_Path = dt.Rows(0).Item("CO_PATH").ToString
                         Co_Code = dt.Rows(0).Item("CO_CODE").ToString
+                    Else
+                        MsgBox("SomeThing Went Wrong In Bill No." & getOrderno)
+                        allSaved = False
+                        Continue For
                     End If
 
 
@@ -918,13 +932,13 @@ Partial Public Class Online_Data_Import_Export
                             End If
                             If Co_State_Code = gstatecode Then
                                 getsgst_p = a
-                                getsgst_a = Product.lossProfit * getGstPer / 100
+                                getsgst_a = Product.lossProfit * a / 100
                                 getcgst_p = C
-                                getcgst_a = Product.lossProfit * getGstPer / 100
+                                getcgst_a = Product.lossProfit * C / 100
                                 getigst_p = 0
                                 getigst_a = 0
                                 gettot_gst_p = a + C
-                                gettot_gst_a = Product.lossProfit * getGstPer / 100 * 2
+                                gettot_gst_a = Product.lossProfit * getGstPer / 100
                             Else
                                 getsgst_p = 0
                                 getsgst_a = 0
@@ -968,6 +982,7 @@ Partial Public Class Online_Data_Import_Export
 
                             Dim response As HttpWebResponse = request.GetResponse()
                             Dim myJsonresponse As String = New StreamReader(response.GetResponseStream()).ReadToEnd()
+                            response.Close()
 
                             ' Parse the JSON response
                             Dim statusResponse As JObject = JObject.Parse(myJsonresponse)
@@ -976,7 +991,7 @@ Partial Public Class Online_Data_Import_Export
                             If status = "success" Then
                                 Console.WriteLine("success")
                             Else
-                                Console.WriteLine("Data ImportStatus Not Changed.")
+                                MsgBox("Data ImportStatus Not Changed.")
                             End If
                         Catch ex As Exception
                             MsgBox(ex.Message & ex.StackTrace)
@@ -984,6 +999,7 @@ Partial Public Class Online_Data_Import_Export
 
                     Catch ex As Exception
                         tran.Rollback()
+                        allSaved = False
                         MsgBox("SomeThing Went Wrong In Bill No." & getOrderno & vbNewLine & ex.Message & ex.StackTrace)
                     Finally
                         If Not cn Is Nothing Then
@@ -992,7 +1008,7 @@ Partial Public Class Online_Data_Import_Export
                         End If
                     End Try
                 Next
-                MsgBox("Data Updated Sucessfully.", vbInformation)
+                If allSaved Then MsgBox("Data Updated Sucessfully.", vbInformation)
 
             End If
         End If

@@ -27,24 +27,25 @@ Public Class frmMain
             Dim jsmsettingpath = EvraroSetting.FileName
             If File.Exists(jsmsettingpath) Then
                 Try
-                    Dim fs As New FileStream(jsmsettingpath, FileMode.Open, FileAccess.Read)
-                    Dim sreader As New StreamReader(fs)
-                    sreader.BaseStream.Seek(0, SeekOrigin.Begin)
-                    sreader.Peek()
-                    txt_server_name.Text = sreader.ReadLine.ToString.Substring(11)
-                    sreader.Peek()
-                    txt_db_name.Text = sreader.ReadLine.ToString.Substring(3)
-                    sreader.Peek()
-                    ' The third line is read only to move past it, but Substring(3) still throws
-                    ' if that line has fewer than 3 characters.
-                    sreader.ReadLine.ToString.Substring(3)
-                    sreader.Peek()
-                    txt_user_name.Text = sreader.ReadLine.ToString.Substring(5)
-                    sreader.Peek()
-                    txt_password.Text = sreader.ReadLine.ToString.Substring(5)
-                    sreader.Peek()
-                    fs.Close()
-                    fs.Dispose()
+                    Using fs As New FileStream(jsmsettingpath, FileMode.Open, FileAccess.Read)
+                        Dim sreader As New StreamReader(fs)
+                        sreader.BaseStream.Seek(0, SeekOrigin.Begin)
+                        sreader.Peek()
+                        txt_server_name.Text = sreader.ReadLine.ToString.Substring(11)
+                        sreader.Peek()
+                        txt_db_name.Text = sreader.ReadLine.ToString.Substring(3)
+                        sreader.Peek()
+                        ' The third line is read only to move past it, but Substring(3) still throws
+                        ' if that line has fewer than 3 characters.
+                        sreader.ReadLine.ToString.Substring(3)
+                        sreader.Peek()
+                        txt_user_name.Text = sreader.ReadLine.ToString.Substring(5)
+                        sreader.Peek()
+                        txt_password.Text = sreader.ReadLine.ToString.Substring(5)
+                        sreader.Peek()
+                        fs.Close()
+                        fs.Dispose()
+                    End Using
                 Catch ex As Exception
                     ' A line shorter than its prefix, or a file with fewer than five lines, throws
                     ' here and is reported as an unsupported format.
@@ -73,17 +74,22 @@ Public Class frmMain
             Else
 
                 deserializedUserDetails = New UserDetails
-                deserializedUserDetails = serializer.Deserialize(Of UserDetails)(httpBack.ToString)
-                ' The file is written before the fields below are read. If the reply lacks user or
-                ' any of these values, ToString throws with UserDetails.Json already on disk.
+                ' A reply that is not JSON, or lacks user or any of these values, is reported as a
+                ' server problem, and UserDetails.Json is written only once they are all read.
+                Try
+                    deserializedUserDetails = serializer.Deserialize(Of UserDetails)(httpBack.ToString)
+                    Me.Refresh()
+                    CompName = deserializedUserDetails.user.comp.ToString
+                    ExpiryDate = deserializedUserDetails.user.expirydate.ToString
+                    Gstin = deserializedUserDetails.user.gstin.ToString
+                    EvraroId = deserializedUserDetails.user.jsmid.ToString
+                    Status = deserializedUserDetails.user.status.ToString
+                    [Type] = deserializedUserDetails.user.type.ToString
+                Catch ex As Exception
+                    MsgBox("Problem In Server Configuration.." & vbNewLine & httpBack.ToString)
+                    Exit Sub
+                End Try
                 File.WriteAllText(Application.StartupPath & "/ApplicationData//UserDetails.Json", Newtonsoft.Json.JsonConvert.SerializeObject(deserializedUserDetails, Newtonsoft.Json.Formatting.Indented))
-                Me.Refresh()
-                CompName = deserializedUserDetails.user.comp.ToString
-                ExpiryDate = deserializedUserDetails.user.expirydate.ToString
-                Gstin = deserializedUserDetails.user.gstin.ToString
-                EvraroId = deserializedUserDetails.user.jsmid.ToString
-                Status = deserializedUserDetails.user.status.ToString
-                [Type] = deserializedUserDetails.user.type.ToString
                 MsgBox(Application.StartupPath & "/ApplicationData//UserDetails.Json" & vbNewLine & "File Sucessfully Created.")
             End If
 

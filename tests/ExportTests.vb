@@ -36,6 +36,35 @@ Public Class ExportTests
         End Using
     End Function
 
+    ''' <summary>Adds an entry of the given table to the online database, as the company's apps do.</summary>
+    Private Shared Sub EnterOnline(table As String, number As String, company As String, total As Decimal, description As String)
+        Using con = MySqlConnFactory.Create("127.0.0.1", 3306, "onlineassist_test", "assist", "assist")
+            con.Open()
+            Using command As New MySql.Data.MySqlClient.MySqlCommand("INSERT INTO " & table & " (`Ord No`, `Bill Date`, Company, Party, Broker, SubTotal, GstPer, GstAmt, " &
+                    "TotDiscount, TotAmount, Remark, Products, `User Id`, `User Mo`, `Created Time`) VALUES (@number, NOW(), @company, 'KRISHNA TRADERS', " &
+                    "'RAMESH BROKER', @total, 0, 0, 0, @total, '', @products, 'U7', '9825000001', NOW())", con)
+                command.Parameters.AddWithValue("@number", number)
+                command.Parameters.AddWithValue("@company", company)
+                command.Parameters.AddWithValue("@total", total)
+                command.Parameters.AddWithValue("@products", "[{""product"":""RAYON 60 GSM"",""productdesc"":""" & description & """,""productid"":""12"",""price"":" & total / 10 & ",""lossProfit"":" & total & ",""quantities"":10}]")
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheOnlineConnectionIsEncryptedAndTakesAPasswordWithASemicolon()
+        Using con = MySqlConnFactory.Create("127.0.0.1", 3306, "onlineassist_test", "assist_semicolon", "as;si=st")
+            con.Open()
+            Using command As New MySql.Data.MySqlClient.MySqlCommand("SHOW SESSION STATUS LIKE 'Ssl_cipher'", con)
+                Using reader = command.ExecuteReader()
+                    reader.Read()
+                    Assert.NotEqual("", reader.GetString(1))
+                End Using
+            End Using
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SlipEntryIsExportedAsAChallanWithTheNextEntryNumberAndAnUncheckedOneIsNot()
         Dim last = CInt(Evraro("SELECT MAX(ENT_NO) AS ENT_NO FROM I_SL_CHALLAN WHERE CO_PATH = 'A01'").Single()("ENT_NO"))
@@ -51,10 +80,19 @@ Public Class ExportTests
 
     <Fact>
     Public Sub SalesAreExportedWithStateTaxesAndMarkedOnline()
-        Export("Sales", "Ord No", "601", "602")
+        ' 603's company is not in Evraro; 604 is a free sample with a zero total.
+        EnterOnline("sales", "603", "ANAND MILLS", 4500, "")
+        EnterOnline("sales", "604", "ANAND SYNTHETICS", 0, "")
+        Dim messages = Export("Sales", "Ord No", "601", "602", "603", "604")
+        Assert.Contains("SomeThing Went Wrong In Bill No.603", messages)
+        Assert.DoesNotContain("Data Updated Sucessfully.", messages)
+        Assert.Empty(Evraro("SELECT ENT_NO FROM T_SALES WHERE NCBILL_NO = '603'"))
+        Assert.Single(Evraro("SELECT ENT_NO FROM T_SALES WHERE NCBILL_NO = '604'"))
         Dim same = Evraro("SELECT ENT_NO, SGST_AMT, CGST_AMT, IGST_AMT FROM T_SALES WHERE NCBILL_NO = '601'").Single()
         Dim other = Evraro("SELECT ENT_NO, SGST_AMT, CGST_AMT, IGST_AMT FROM T_SALES WHERE NCBILL_NO = '602'").Single()
-        Assert.Equal(2, Evraro("SELECT SR_NO FROM T_SL_ITEM WHERE CO_PATH = 'A01' AND ENT_NO = " & same("ENT_NO")).Length)
+        ' 5% of 9000 in the company's state: 225 SGST and 225 CGST on the bill, 112.50 each on its two lines.
+        Assert.Equal({225D, 225D}, {CDec(same("SGST_AMT")), CDec(same("CGST_AMT"))})
+        Assert.Equal({112.5D, 112.5D}, Evraro("SELECT SGST_A FROM T_SL_ITEM WHERE CO_PATH = 'A01' AND ENT_NO = " & same("ENT_NO")).Select(Function(r) CDec(r("SGST_A"))).ToArray())
         ' The ledger takes SGST (71) and CGST (74) within the company's state, IGST (77) outside it.
         Dim taxAccounts = Function(sale As DataRow) Evraro("SELECT AC_CODE FROM T_TRANDATA WHERE TR_TYPE = 'SL' AND CR_AMOUNT > 0 AND AC_CODE > 1 AND ENT_NO = " & sale("ENT_NO")).Select(Function(r) CInt(r("AC_CODE"))).ToArray()
         Assert.Equal({71, 74}, taxAccounts(same))
@@ -67,11 +105,15 @@ Public Class ExportTests
 
     <Fact>
     Public Sub SalesOrderIsExportedAndMarkedOnline()
-        Export("Sales Order", "Ord No", "701")
+        ' 703's description is longer than the item's remark column, so its insert fails.
+        EnterOnline("sales_order", "703", "ANAND SYNTHETICS", 4500, New String("X"c, 101))
+        Assert.DoesNotContain("Data Updated Sucessfully.", Export("Sales Order", "Ord No", "701", "703"))
+        Assert.Empty(Evraro("SELECT ENT_NO FROM I_SL_ORDER WHERE NCBILL_NO = '703'"))
         Dim order = Evraro("SELECT ENT_NO, AC_CODE, NET_TOT FROM I_SL_ORDER WHERE NCBILL_NO = '701'").Single()
         Assert.Equal(101, order("AC_CODE"))
         Dim items = Evraro("SELECT SR_NO, SGST_A, IGST_A FROM I_SL_ORD_IT WHERE CO_PATH = 'A01' AND ENT_NO = " & order("ENT_NO"))
         Assert.Equal(1, items.Single()("SR_NO"))
+        Assert.Equal(112.5D, CDec(items.Single()("SGST_A")))
         Assert.Equal("Exported", ImportStatus("sales_order", "701"))
         Assert.Equal("Pending", ImportStatus("sales_order", "702"))
     End Sub

@@ -40,7 +40,13 @@ Public Class SyncTests
                           "PURCHASEOUTSTANDING", "PROFITLOSS", "BALANCESHEET", "DASHBOARDDATA", "TRNS"}
             Assert.True(Report(folder, name).Count > 0, name)
         Next
-        Assert.True(File.Exists(Path.Combine(folder, ".htaccess")))
+        Assert.StartsWith("RewriteEngine On" & vbLf, File.ReadAllText(Path.Combine(folder, ".htaccess")))
+        Dim time = Report(folder, "TIME").Single()
+        Dim shown = Date.ParseExact(time("id").ToString(), "dd-MM-yyyy hh:mm:ss tt", Nothing)
+        Assert.InRange((Date.ParseExact(time("timeForUpdate").ToString(), "yyyy-MM-dd HH:mm:ss", Nothing) - shown).TotalSeconds, 0, 2)
+        ' The job issue's 5 pieces leave the stock, and the mill's receipt of this year counts against its issue.
+        Assert.Equal(5D, CDec(Report(folder, "ITLEDGER").SelectMany(Function(i) i("billDetails")).Single(Function(b) b("BT").ToString() = "ISSJB")("LP")))
+        Assert.Equal(0D, CDec(QueryToDataTable("SELECT TOT_BAL_QTY FROM APP_VW_PROCESS_STOCK_DTL WHERE CO_PATH = 'A01' AND ENT_NO = 1").Rows(0)(0)))
         Dim received = WaitForUpload(before)
         Assert.Equal(File.ReadAllBytes(Path.Combine(Application.StartupPath, "ApplicationData", "Latest.zip")), File.ReadAllBytes(Path.Combine(received, "blob.zip")))
         Dim fields = Newtonsoft.Json.Linq.JObject.Parse(File.ReadAllText(Path.Combine(received, "fields.json")))
@@ -81,6 +87,11 @@ Public Class SyncTests
             Assert.True(Report(folder, name).Count > 0, name)
         Next
         Assert.DoesNotContain(vbLf & "BLS -> Json File Created Sucessfully.", allSucess)
+        Assert.Equal(ccc_from_year, Report(folder, "AGCYPCORDER")(0)("YR").ToString())
+        ' Bill A-1 of 21000 is paid 10000 with a discount of 500.
+        Assert.Equal(10500D, CDec(Report(folder, "AGCYOUTSTANDING").SelectMany(Function(p) p("billDetails")).Single(Function(b) b("BLL").ToString() = "A-1")("BA")))
+        ' The outstanding of a company with a GST number also holds the agency's advance voucher V-1.
+        Assert.Equal(500D, CDec(QueryToDataTable("SELECT BAL_AMT FROM APP_EVRARO_VW_OS_AGENCYNEW_ALL WHERE NCBILL_NO = 'V-1'").Rows(0)(0)))
     End Sub
 
     ''' <summary>Sets what FrmAssist.Load reads from the two json files.</summary>

@@ -72,6 +72,14 @@ Public Class TrayTests
             Assert.Equal(30 * 60 * 1000, tray.Timer1.Interval)
             tray.Timer1.Stop()
             tray.NotifyIcon1.Visible = False
+            ' A value that is not a number of minutes falls back to three hours, which the tick then matches.
+            File.WriteAllText(Path.Combine(Application.StartupPath, "EnableInterval.txt"), "abc")
+            Dim restarted As New FrmAssist
+            restarted.Show()
+            restarted.Timer1.Stop()
+            restarted.NotifyIcon1.Visible = False
+            Assert.Equal(3 * 60 * 60 * 1000, restarted.Timer1.Interval)
+            Assert.Equal("180", GetType(FrmAssist).GetField("IntervalMinutes", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(restarted))
         Finally
             File.Delete(Path.Combine(data, "UserDetails.Json"))
             File.Delete(Path.Combine(data, "Assistant.Json"))
