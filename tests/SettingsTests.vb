@@ -44,6 +44,14 @@ Public Class SettingsTests
             form.txtpass.Text = "wrong"
             Assert.StartsWith("Problem In Server Configuration..", Answered(Sub() form.btn_chk_online_server.PerformClick()).Single())
             Assert.False(File.Exists(Path.Combine(data, "UserDetails.Json")))
+            ' A user registered online without a company name gets none either.
+            form.txt_gst.Text = "24AAACN9012H1Z8"
+            form.txt_mono.Text = "9825000003"
+            form.txtpass.Text = "new123"
+            Assert.StartsWith("Problem In Server Configuration..", Answered(Sub() form.btn_chk_online_server.PerformClick()).Single())
+            Assert.False(File.Exists(Path.Combine(data, "UserDetails.Json")))
+            form.txt_gst.Text = "24AAACT1234F1Z5"
+            form.txt_mono.Text = "9825000001"
             form.txtpass.Text = "textile123"
             Try
                 Assert.Contains("File Sucessfully Created.", Answered(Sub() form.btn_chk_online_server.PerformClick()).Single())
