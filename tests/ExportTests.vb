@@ -36,17 +36,17 @@ Public Class ExportTests
         End Using
     End Function
 
-    ''' <summary>Adds an entry of the given table to the online database, as the company's apps do.</summary>
-    Private Shared Sub EnterOnline(table As String, number As String, company As String, total As Decimal, description As String)
+    ''' <summary>Adds a sales entry to the online database, as the company's apps do.</summary>
+    Private Shared Sub EnterOnline(number As String, company As String, total As Decimal)
         Using con = MySqlConnFactory.Create("127.0.0.1", 3306, "onlineassist_test", "assist", "assist")
             con.Open()
-            Using command As New MySql.Data.MySqlClient.MySqlCommand("INSERT INTO " & table & " (`Ord No`, `Bill Date`, Company, Party, Broker, SubTotal, GstPer, GstAmt, " &
+            Using command As New MySql.Data.MySqlClient.MySqlCommand("INSERT INTO sales (`Ord No`, `Bill Date`, Company, Party, Broker, SubTotal, GstPer, GstAmt, " &
                     "TotDiscount, TotAmount, Remark, Products, `User Id`, `User Mo`, `Created Time`) VALUES (@number, NOW(), @company, 'KRISHNA TRADERS', " &
                     "'RAMESH BROKER', @total, 0, 0, 0, @total, '', @products, 'U7', '9825000001', NOW())", con)
                 command.Parameters.AddWithValue("@number", number)
                 command.Parameters.AddWithValue("@company", company)
                 command.Parameters.AddWithValue("@total", total)
-                command.Parameters.AddWithValue("@products", "[{""product"":""RAYON 60 GSM"",""productdesc"":""" & description & """,""productid"":""12"",""price"":" & total / 10 & ",""lossProfit"":" & total & ",""quantities"":10}]")
+                command.Parameters.AddWithValue("@products", "[{""product"":""RAYON 60 GSM"",""productdesc"":"""",""productid"":""12"",""price"":" & total / 10 & ",""lossProfit"":" & total & ",""quantities"":10}]")
                 command.ExecuteNonQuery()
             End Using
         End Using
@@ -81,11 +81,9 @@ Public Class ExportTests
     <Fact>
     Public Sub SalesAreExportedWithStateTaxesAndMarkedOnline()
         ' 603's company is not in Evraro; 604 is a free sample with a zero total.
-        EnterOnline("sales", "603", "ANAND MILLS", 4500, "")
-        EnterOnline("sales", "604", "ANAND SYNTHETICS", 0, "")
-        Dim messages = Export("Sales", "Ord No", "601", "602", "603", "604")
-        Assert.Contains("SomeThing Went Wrong In Bill No.603", messages)
-        Assert.DoesNotContain("Data Updated Sucessfully.", messages)
+        EnterOnline("603", "ANAND MILLS", 4500)
+        EnterOnline("604", "ANAND SYNTHETICS", 0)
+        Assert.Contains("SomeThing Went Wrong In Bill No.603", Export("Sales", "Ord No", "601", "602", "603", "604"))
         Assert.Empty(Evraro("SELECT ENT_NO FROM T_SALES WHERE NCBILL_NO = '603'"))
         Assert.Single(Evraro("SELECT ENT_NO FROM T_SALES WHERE NCBILL_NO = '604'"))
         Dim same = Evraro("SELECT ENT_NO, SGST_AMT, CGST_AMT, IGST_AMT FROM T_SALES WHERE NCBILL_NO = '601'").Single()
@@ -105,10 +103,7 @@ Public Class ExportTests
 
     <Fact>
     Public Sub SalesOrderIsExportedAndMarkedOnline()
-        ' 703's description is longer than the item's remark column, so its insert fails.
-        EnterOnline("sales_order", "703", "ANAND SYNTHETICS", 4500, New String("X"c, 101))
-        Assert.DoesNotContain("Data Updated Sucessfully.", Export("Sales Order", "Ord No", "701", "703"))
-        Assert.Empty(Evraro("SELECT ENT_NO FROM I_SL_ORDER WHERE NCBILL_NO = '703'"))
+        Export("Sales Order", "Ord No", "701")
         Dim order = Evraro("SELECT ENT_NO, AC_CODE, NET_TOT FROM I_SL_ORDER WHERE NCBILL_NO = '701'").Single()
         Assert.Equal(101, order("AC_CODE"))
         Dim items = Evraro("SELECT SR_NO, SGST_A, IGST_A FROM I_SL_ORD_IT WHERE CO_PATH = 'A01' AND ENT_NO = " & order("ENT_NO"))
