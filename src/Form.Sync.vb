@@ -121,7 +121,8 @@ Partial Public Class FormSync
         For i As Integer = 0 To table.Rows.Count - 1 Step 1
             ' A group starts whenever ENT, TRC or COP changes from the previous row. BLL and YR for
             ' the header are taken from the first row of that run.
-            If Not table.Rows(i)("ENT") & "|" & table.Rows(i)("TRC") & "|" & table.Rows(i)("COP") = CategoryID Then
+            Dim bill As String = table.Rows(i)("ENT") & "|" & table.Rows(i)("TRC") & "|" & table.Rows(i)("COP")
+            If Not bill = CategoryID Then
                 Dim BillsAdd As New PDET With {
                                     .ENT = Convert.ToString(table.Rows(i)("ENT").ToString.Trim),
                                 .COP = Convert.ToString(table.Rows(i)("COP").ToString.Trim).ToString.Trim,
@@ -130,7 +131,7 @@ Partial Public Class FormSync
                                 .TRC = Convert.ToString(table.Rows(i)("TRC").ToString.Trim),
                                 .billDetails = PDET_GetBilllists(table.Rows(i)("ENT"), table.Rows(i)("COP"), table.Rows(i)("TRC"), table)
                              }
-                CategoryID = table.Rows(i)("ENT") & "|" & table.Rows(i)("TRC") & "|" & table.Rows(i)("COP")
+                CategoryID = bill
                 objlist.Add(BillsAdd)
             End If
         Next
@@ -283,7 +284,8 @@ Partial Public Class FormSync
         For i As Integer = 0 To table.Rows.Count - 1 Step 1
             ' Each order (ENT and COP) of a party gets its own header, from the first row of that
             ' order, with that order's detail rows.
-            If Not table.Rows(i)("PRTY") & "|" & table.Rows(i)("ENT") & "|" & table.Rows(i)("COP") = CategoryID Then
+            Dim order As String = table.Rows(i)("PRTY") & "|" & table.Rows(i)("ENT") & "|" & table.Rows(i)("COP")
+            If Not order = CategoryID Then
                 Dim salesAdd As New SLOD With {.ENT = Convert.ToString(table.Rows(i)("ENT").ToString.Trim),
                                     .COP = Convert.ToString(table.Rows(i)("COP").ToString.Trim),
                                     .DT = If(IsDBNull(table.Rows(i)("DT")), "", Format(table.Rows(i)("DT"), "dd/MM/yyyy")),
@@ -292,7 +294,7 @@ Partial Public Class FormSync
                                     .BRK = Convert.ToString(table.Rows(i)("BRK").ToString.Trim),
                                 .billDetails = SLOD_GetBilllists(table.Rows(i)("PRTY"), table.Rows(i)("ENT"), table.Rows(i)("COP"), table)
                              }
-                CategoryID = table.Rows(i)("PRTY") & "|" & table.Rows(i)("ENT") & "|" & table.Rows(i)("COP")
+                CategoryID = order
                 objlist.Add(salesAdd)
             End If
         Next

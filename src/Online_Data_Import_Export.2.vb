@@ -393,9 +393,9 @@ Partial Public Class Online_Data_Import_Export
 
                     If Co_State_Code = gstatecode Then
                         a = getGstPer / 2 'SGST PER
-                        B1 = (getGstAmt / 2) / allProducts.Count 'SGST AMT
+                        B1 = getGstAmt / 2 'SGST AMT of the bill
                         C = getGstPer / 2 'CGST PER
-                        D = (getGstAmt / 2) / allProducts.Count 'CGST AMT
+                        D = getGstAmt / 2 'CGST AMT of the bill
                     Else
                         E1 = getGstPer 'IGST PER
                         F = getGstAmt / allProducts.Count 'IGST AMT
@@ -478,8 +478,8 @@ Partial Public Class Online_Data_Import_Export
                         SLSV.T_TO_KGS = qtyN
                     End If
                     SLSV.T_TO_QTY1 = 0
-                    SLSV.T_SGST_AMT = B1 * allProducts.Count
-                    SLSV.T_CGST_AMT = D * allProducts.Count
+                    SLSV.T_SGST_AMT = B1
+                    SLSV.T_CGST_AMT = D
                     SLSV.T_IGST_AMT = F * allProducts.Count
                     SLSV.T_CESS_AMT = 0
                     SLSV.T_TCS_PER = 0
