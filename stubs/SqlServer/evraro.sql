@@ -116,7 +116,7 @@ CREATE TABLE I_SL_ORD_IT (CO_PATH varchar(100), ENT_NO int, TR_CODE int, TR_TYPE
 CREATE TABLE T_CASH_RPD (CO_PATH varchar(10), ENT_NO int, SR_NO int, SP_TYPE varchar(10), XX_ENT int, ADJUST numeric(18,2),
   TOT_DISC numeric(18,2), NEW varchar(1), PRIMARY KEY (CO_PATH, ENT_NO, SR_NO));
 
--- The other tables and columns that the program's own views (FormSync.2.vb) read.
+-- The other tables and columns that the program's own views (FormSync.Views.vb) read.
 CREATE TABLE I_AGENCY_SL_ORDER (AC_CODE int, BILL_DATE date, BR_CODE int, CO_PATH varchar(100), DL_CODE int, ENT_NO
   int, LOT_NO varchar(100), NCBILL_NO varchar(100), OPEN_CLOSE varchar(100), REMARK_1 varchar(100), REMARK_2
   varchar(100));
