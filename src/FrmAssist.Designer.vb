@@ -26,19 +26,19 @@ Partial Class FrmAssist
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmAssist))
         Me.NotifyIcon1 = New System.Windows.Forms.NotifyIcon(Me.components)
         Me.cms = New System.Windows.Forms.ContextMenuStrip(Me.components)
-        Me.MenuItem0 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem2 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem3 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem4 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem5 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem6 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem7 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem8 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem9 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem10 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.openApplicationMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.syncCurrentYearMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.syncLastYearMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.createShortcutMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.enableMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.runAtStartupMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.settingsMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.successDetailsMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.errorDetailsMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.helpMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.downloadApplicationMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.exitMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem11 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.importExportMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Pic_Brand = New System.Windows.Forms.PictureBox()
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
@@ -55,92 +55,92 @@ Partial Class FrmAssist
         '
         'cms
         '
-        Me.cms.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem0, Me.MenuItem1, Me.MenuItem2, Me.MenuItem3, Me.MenuItem4, Me.MenuItem5, Me.MenuItem6, Me.MenuItem7, Me.MenuItem8, Me.MenuItem9, Me.MenuItem10, Me.exitMenuItem, Me.MenuItem11})
+        Me.cms.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.openApplicationMenuItem, Me.syncCurrentYearMenuItem, Me.syncLastYearMenuItem, Me.createShortcutMenuItem, Me.enableMenuItem, Me.runAtStartupMenuItem, Me.settingsMenuItem, Me.successDetailsMenuItem, Me.errorDetailsMenuItem, Me.helpMenuItem, Me.downloadApplicationMenuItem, Me.exitMenuItem, Me.importExportMenuItem})
         Me.cms.Name = "cms"
         Me.cms.ShowCheckMargin = True
         Me.cms.ShowImageMargin = False
         Me.cms.Size = New System.Drawing.Size(258, 290)
         '
-        'MenuItem0
+        'openApplicationMenuItem
         '
-        Me.MenuItem0.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.MenuItem0.ForeColor = System.Drawing.SystemColors.InfoText
-        Me.MenuItem0.Name = "MenuItem0"
-        Me.MenuItem0.Size = New System.Drawing.Size(257, 22)
-        Me.MenuItem0.Text = "Open Application"
+        Me.openApplicationMenuItem.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.openApplicationMenuItem.ForeColor = System.Drawing.SystemColors.InfoText
+        Me.openApplicationMenuItem.Name = "openApplicationMenuItem"
+        Me.openApplicationMenuItem.Size = New System.Drawing.Size(257, 22)
+        Me.openApplicationMenuItem.Text = "Open Application"
         '
-        'MenuItem1
+        'syncCurrentYearMenuItem
         '
-        Me.MenuItem1.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.MenuItem1.ForeColor = System.Drawing.Color.DarkGreen
-        Me.MenuItem1.Name = "MenuItem1"
-        Me.MenuItem1.Size = New System.Drawing.Size(257, 22)
-        Me.MenuItem1.Text = "Start Sync Current Year"
+        Me.syncCurrentYearMenuItem.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.syncCurrentYearMenuItem.ForeColor = System.Drawing.Color.DarkGreen
+        Me.syncCurrentYearMenuItem.Name = "syncCurrentYearMenuItem"
+        Me.syncCurrentYearMenuItem.Size = New System.Drawing.Size(257, 22)
+        Me.syncCurrentYearMenuItem.Text = "Start Sync Current Year"
         '
-        'MenuItem2
+        'syncLastYearMenuItem
         '
-        Me.MenuItem2.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold)
-        Me.MenuItem2.ForeColor = System.Drawing.Color.DarkViolet
-        Me.MenuItem2.Name = "MenuItem2"
-        Me.MenuItem2.Size = New System.Drawing.Size(257, 22)
-        Me.MenuItem2.Text = "Start Sync Last Year"
+        Me.syncLastYearMenuItem.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.syncLastYearMenuItem.ForeColor = System.Drawing.Color.DarkViolet
+        Me.syncLastYearMenuItem.Name = "syncLastYearMenuItem"
+        Me.syncLastYearMenuItem.Size = New System.Drawing.Size(257, 22)
+        Me.syncLastYearMenuItem.Text = "Start Sync Last Year"
         '
-        'MenuItem3
+        'createShortcutMenuItem
         '
-        Me.MenuItem3.Font = New System.Drawing.Font("Segoe UI", 9.0!)
-        Me.MenuItem3.Name = "MenuItem3"
-        Me.MenuItem3.Size = New System.Drawing.Size(257, 22)
-        Me.MenuItem3.Text = "Create Shortcut In Dasktop "
+        Me.createShortcutMenuItem.Font = New System.Drawing.Font("Segoe UI", 9.0!)
+        Me.createShortcutMenuItem.Name = "createShortcutMenuItem"
+        Me.createShortcutMenuItem.Size = New System.Drawing.Size(257, 22)
+        Me.createShortcutMenuItem.Text = "Create Shortcut In Dasktop "
         '
-        'MenuItem4
+        'enableMenuItem
         '
-        Me.MenuItem4.Name = "MenuItem4"
-        Me.MenuItem4.Size = New System.Drawing.Size(257, 22)
-        Me.MenuItem4.Text = "Enable Interval In180 Minutes"
+        Me.enableMenuItem.Name = "enableMenuItem"
+        Me.enableMenuItem.Size = New System.Drawing.Size(257, 22)
+        Me.enableMenuItem.Text = "Enable Interval In180 Minutes"
         '
-        'MenuItem5
+        'runAtStartupMenuItem
         '
-        Me.MenuItem5.Name = "MenuItem5"
-        Me.MenuItem5.Size = New System.Drawing.Size(257, 22)
-        Me.MenuItem5.Text = "Run At Windows Startup"
+        Me.runAtStartupMenuItem.Name = "runAtStartupMenuItem"
+        Me.runAtStartupMenuItem.Size = New System.Drawing.Size(257, 22)
+        Me.runAtStartupMenuItem.Text = "Run At Windows Startup"
         '
-        'MenuItem6
+        'settingsMenuItem
         '
-        Me.MenuItem6.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold)
-        Me.MenuItem6.ForeColor = System.Drawing.SystemColors.Desktop
-        Me.MenuItem6.Name = "MenuItem6"
-        Me.MenuItem6.Size = New System.Drawing.Size(257, 22)
-        Me.MenuItem6.Text = "Settings..."
+        Me.settingsMenuItem.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.settingsMenuItem.ForeColor = System.Drawing.SystemColors.Desktop
+        Me.settingsMenuItem.Name = "settingsMenuItem"
+        Me.settingsMenuItem.Size = New System.Drawing.Size(257, 22)
+        Me.settingsMenuItem.Text = "Settings..."
         '
-        'MenuItem7
+        'successDetailsMenuItem
         '
-        Me.MenuItem7.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold)
-        Me.MenuItem7.ForeColor = System.Drawing.Color.Navy
-        Me.MenuItem7.Name = "MenuItem7"
-        Me.MenuItem7.Size = New System.Drawing.Size(257, 22)
-        Me.MenuItem7.Text = "Sucess Details . ."
+        Me.successDetailsMenuItem.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.successDetailsMenuItem.ForeColor = System.Drawing.Color.Navy
+        Me.successDetailsMenuItem.Name = "successDetailsMenuItem"
+        Me.successDetailsMenuItem.Size = New System.Drawing.Size(257, 22)
+        Me.successDetailsMenuItem.Text = "Sucess Details . ."
         '
-        'MenuItem8
+        'errorDetailsMenuItem
         '
-        Me.MenuItem8.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold)
-        Me.MenuItem8.ForeColor = System.Drawing.Color.Crimson
-        Me.MenuItem8.Name = "MenuItem8"
-        Me.MenuItem8.Size = New System.Drawing.Size(257, 22)
-        Me.MenuItem8.Text = "Error Details . ."
+        Me.errorDetailsMenuItem.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.errorDetailsMenuItem.ForeColor = System.Drawing.Color.Crimson
+        Me.errorDetailsMenuItem.Name = "errorDetailsMenuItem"
+        Me.errorDetailsMenuItem.Size = New System.Drawing.Size(257, 22)
+        Me.errorDetailsMenuItem.Text = "Error Details . ."
         '
-        'MenuItem9
+        'helpMenuItem
         '
-        Me.MenuItem9.Name = "MenuItem9"
-        Me.MenuItem9.Size = New System.Drawing.Size(257, 22)
-        Me.MenuItem9.Text = "Help Menu"
+        Me.helpMenuItem.Name = "helpMenuItem"
+        Me.helpMenuItem.Size = New System.Drawing.Size(257, 22)
+        Me.helpMenuItem.Text = "Help Menu"
         '
-        'MenuItem10
+        'downloadApplicationMenuItem
         '
-        Me.MenuItem10.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.MenuItem10.ForeColor = System.Drawing.SystemColors.Highlight
-        Me.MenuItem10.Name = "MenuItem10"
-        Me.MenuItem10.Size = New System.Drawing.Size(257, 22)
-        Me.MenuItem10.Text = "Download Application"
+        Me.downloadApplicationMenuItem.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.downloadApplicationMenuItem.ForeColor = System.Drawing.SystemColors.Highlight
+        Me.downloadApplicationMenuItem.Name = "downloadApplicationMenuItem"
+        Me.downloadApplicationMenuItem.Size = New System.Drawing.Size(257, 22)
+        Me.downloadApplicationMenuItem.Text = "Download Application"
         '
         'exitMenuItem
         '
@@ -150,13 +150,13 @@ Partial Class FrmAssist
         Me.exitMenuItem.Size = New System.Drawing.Size(257, 22)
         Me.exitMenuItem.Text = "Exit"
         '
-        'MenuItem11
+        'importExportMenuItem
         '
-        Me.MenuItem11.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.MenuItem11.ForeColor = System.Drawing.Color.Red
-        Me.MenuItem11.Name = "MenuItem11"
-        Me.MenuItem11.Size = New System.Drawing.Size(257, 22)
-        Me.MenuItem11.Text = "Entry Data On Server And Export"
+        Me.importExportMenuItem.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.importExportMenuItem.ForeColor = System.Drawing.Color.Red
+        Me.importExportMenuItem.Name = "importExportMenuItem"
+        Me.importExportMenuItem.Size = New System.Drawing.Size(257, 22)
+        Me.importExportMenuItem.Text = "Entry Data On Server And Export"
         '
         'Label1
         '
@@ -219,21 +219,21 @@ Partial Class FrmAssist
 
     Friend WithEvents NotifyIcon1 As NotifyIcon
     Friend WithEvents cms As ContextMenuStrip
-    Friend WithEvents MenuItem6 As ToolStripMenuItem
-    Friend WithEvents MenuItem4 As ToolStripMenuItem
-    Friend WithEvents MenuItem5 As ToolStripMenuItem
+    Friend WithEvents settingsMenuItem As ToolStripMenuItem
+    Friend WithEvents enableMenuItem As ToolStripMenuItem
+    Friend WithEvents runAtStartupMenuItem As ToolStripMenuItem
     Friend WithEvents exitMenuItem As ToolStripMenuItem
-    Friend WithEvents MenuItem3 As ToolStripMenuItem
-    Friend WithEvents MenuItem9 As ToolStripMenuItem
+    Friend WithEvents createShortcutMenuItem As ToolStripMenuItem
+    Friend WithEvents helpMenuItem As ToolStripMenuItem
     Friend WithEvents Label1 As Label
     Private WithEvents Pic_Brand As PictureBox
     Friend WithEvents Timer1 As Timer
     Friend WithEvents Label2 As Label
-    Friend WithEvents MenuItem8 As ToolStripMenuItem
-    Friend WithEvents MenuItem2 As ToolStripMenuItem
-    Friend WithEvents MenuItem7 As ToolStripMenuItem
-    Friend WithEvents MenuItem1 As ToolStripMenuItem
-    Friend WithEvents MenuItem0 As ToolStripMenuItem
-    Friend WithEvents MenuItem10 As ToolStripMenuItem
-    Friend WithEvents MenuItem11 As ToolStripMenuItem
+    Friend WithEvents errorDetailsMenuItem As ToolStripMenuItem
+    Friend WithEvents syncLastYearMenuItem As ToolStripMenuItem
+    Friend WithEvents successDetailsMenuItem As ToolStripMenuItem
+    Friend WithEvents syncCurrentYearMenuItem As ToolStripMenuItem
+    Friend WithEvents openApplicationMenuItem As ToolStripMenuItem
+    Friend WithEvents downloadApplicationMenuItem As ToolStripMenuItem
+    Friend WithEvents importExportMenuItem As ToolStripMenuItem
 End Class

@@ -42,7 +42,7 @@ Partial Public Class FrmAssist
         If Loaded Then Exit Sub
         Loaded = True
         ' The Help item shows the executable path; clicking it opens the install folder.
-        MenuItem9.Text = Application.ExecutablePath
+        helpMenuItem.Text = Application.ExecutablePath
         ' This is to make main form invisible one it is loaded in first run
 
         Me.Visible = False
@@ -87,7 +87,7 @@ Partial Public Class FrmAssist
             ' Deserialize from FILE to Object
             deserializedAssistDetails = serializer.Deserialize(Of AssistHelp)(sText)
             If deserializedAssistDetails.runatstartup = True Then
-                MenuItem5.Checked = True
+                runAtStartupMenuItem.Checked = True
             End If
             server = deserializedAssistDetails.servername
             dbname = deserializedAssistDetails.dbname
@@ -98,21 +98,21 @@ Partial Public Class FrmAssist
             Gstin = deserializedAssistDetails.gst
             mono = deserializedAssistDetails.mono
             ' The menu is attached to the tray only when Assistant.Json loads; re-adding the items
-            ' fixes this order, with MenuItem11 after MenuItem6.
-            cms.Items.Add(MenuItem0)
-            cms.Items.Add(MenuItem1)
-            cms.Items.Add(MenuItem2)
-            cms.Items.Add(MenuItem3)
-            cms.Items.Add(MenuItem4)
-            cms.Items.Add(MenuItem5)
-            cms.Items.Add(MenuItem6)
-            cms.Items.Add(MenuItem11)
-            cms.Items.Add(MenuItem7)
-            cms.Items.Add(MenuItem8)
-            cms.Items.Add(MenuItem9)
-            cms.Items.Add(MenuItem10)
+            ' fixes this order, with importExportMenuItem after settingsMenuItem.
+            cms.Items.Add(openApplicationMenuItem)
+            cms.Items.Add(syncCurrentYearMenuItem)
+            cms.Items.Add(syncLastYearMenuItem)
+            cms.Items.Add(createShortcutMenuItem)
+            cms.Items.Add(enableMenuItem)
+            cms.Items.Add(runAtStartupMenuItem)
+            cms.Items.Add(settingsMenuItem)
+            cms.Items.Add(importExportMenuItem)
+            cms.Items.Add(successDetailsMenuItem)
+            cms.Items.Add(errorDetailsMenuItem)
+            cms.Items.Add(helpMenuItem)
+            cms.Items.Add(downloadApplicationMenuItem)
             cms.Items.Add(exitMenuItem)
-            MenuItem3.Font = New Font(MenuItem1.Font, FontStyle.Bold)
+            createShortcutMenuItem.Font = New Font(syncCurrentYearMenuItem.Font, FontStyle.Bold)
             NotifyIcon1.ContextMenuStrip = cms
             NotifyIcon1.Visible = True
             NotifyIcon1.BalloonTipIcon = ToolTipIcon.Info ' This parameter changes also the context menu icon.
@@ -139,15 +139,15 @@ Partial Public Class FrmAssist
 
 
         If deserializedAssistDetails.runatstartup = True Then
-            MenuItem5.Checked = True
+            runAtStartupMenuItem.Checked = True
         End If
         ' The file's presence turns timed sync on and its text holds the minutes.
         Dim paths As String = Application.StartupPath & "\EnableInterval.txt"
         If File.Exists(paths) Then
-            MenuItem4.Checked = True
+            enableMenuItem.Checked = True
             If File.Exists(paths) Then
                 Dim x As String = File.ReadAllText(Application.StartupPath & "\EnableInterval.txt").ToString()
-                MenuItem4.Text = "Enter Interval In " + x + " Minutes"
+                enableMenuItem.Text = "Enter Interval In " + x + " Minutes"
                 If Integer.TryParse(x, IntervalMinutes) Then
                     IntervalMinutes = x
                 End If
@@ -177,7 +177,7 @@ Partial Public Class FrmAssist
     ''' Writes a shortcut on the current user's desktop through late-bound WScript.Shell, targeting
     ''' AppAssist.exe in the startup folder rather than ExecutablePath.
     ''' </summary>
-    Public Sub CreateShortcutInStartUp(ByVal Descrip As String)
+    Public Sub CreateShortcutInDesktop(ByVal Descrip As String)
         Dim WshShell As Object
         Dim oShortcut As Object
         WshShell = CreateObject("WScript.Shell")
@@ -192,18 +192,18 @@ Partial Public Class FrmAssist
         oShortcut.Save()
     End Sub
 
-    Private Sub enableMenuItem_Click(sender As Object, e As EventArgs) Handles MenuItem4.Click
-        If MenuItem4.Checked = True Then
-            MenuItem4.Checked = False
+    Private Sub enableMenuItem_Click(sender As Object, e As EventArgs) Handles enableMenuItem.Click
+        If enableMenuItem.Checked = True Then
+            enableMenuItem.Checked = False
             File.Delete(Application.StartupPath & "\EnableInterval.txt")
             NotifyIcon1.BalloonTipText = "DisAbled Interval"
             Timer1.Enabled = False
             Timer1.Stop()
         Else
-            MenuItem4.Checked = True
+            enableMenuItem.Checked = True
             Dim x As String
             x = InputBox("Enter Interval Minutes", "Enter Minutes", "180")
-            MenuItem4.Text = "Enter Interval In " + x + " Minutes"
+            enableMenuItem.Text = "Enter Interval In " + x + " Minutes"
             ' The entered text is stored as is and becomes IntervalMinutes now, as at the next load.
             File.WriteAllText(Application.StartupPath & "\EnableInterval.txt", x)
             Try
@@ -220,7 +220,7 @@ Partial Public Class FrmAssist
         End If
         NotifyIcon1.ShowBalloonTip(50)
     End Sub
-    Private Sub settingsMenuItem_Click(sender As Object, e As EventArgs) Handles MenuItem6.Click
+    Private Sub settingsMenuItem_Click(sender As Object, e As EventArgs) Handles settingsMenuItem.Click
         ' deserializedAssistDetails is set here, because Load ends the process when it failed to
         ' load.
         Dim settings As New frmMain
@@ -233,12 +233,12 @@ Partial Public Class FrmAssist
         settings.txt_password.Text = deserializedAssistDetails.password.ToString
         settings.ShowDialog()
     End Sub
-    Private Sub runAtStartupMenuItem_Click(sender As Object, e As EventArgs) Handles MenuItem5.Click
+    Private Sub runAtStartupMenuItem_Click(sender As Object, e As EventArgs) Handles runAtStartupMenuItem.Click
 
         Dim assemblyName As String = "Online Assistant Evraro"
         Dim assemblyPath As String = Application.ExecutablePath
-        If MenuItem5.Checked = True Then
-            MenuItem5.Checked = False
+        If runAtStartupMenuItem.Checked = True Then
+            runAtStartupMenuItem.Checked = False
             ' The value name must match the one written below, or turning the option off leaves
             ' the old entry.
             Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
@@ -248,7 +248,7 @@ Partial Public Class FrmAssist
             deserializedAssistDetails.runatstartup = False
             NotifyIcon1.BalloonTipText = "DisAbled Run @ Startup"
         Else
-            MenuItem5.Checked = True
+            runAtStartupMenuItem.Checked = True
             Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
                 key.SetValue(assemblyName, assemblyPath)
             End Using
@@ -278,13 +278,13 @@ Partial Public Class FrmAssist
         End If
     End Sub
 
-    Private Sub helpMenuItem_Click(sender As Object, e As EventArgs) Handles MenuItem9.Click
+    Private Sub helpMenuItem_Click(sender As Object, e As EventArgs) Handles helpMenuItem.Click
         Process.Start(Application.StartupPath)
     End Sub
 
-    Private Sub genEWBMenuItem_Click(sender As Object, e As EventArgs) Handles MenuItem3.Click
+    Private Sub createShortcutMenuItem_Click(sender As Object, e As EventArgs) Handles createShortcutMenuItem.Click
         Try
-            CreateShortcutInStartUp("Online Sync - Evraro")
+            CreateShortcutInDesktop("Online Sync - Evraro")
         Catch ex As Exception
             MsgBox(ex.Message, vbOKOnly)
         End Try
@@ -312,7 +312,7 @@ Partial Public Class FrmAssist
 
     End Sub
 
-    Private Sub SyncDetailsMenuItem_Click(sender As Object, e As EventArgs) Handles MenuItem8.Click
+    Private Sub errorDetailsMenuItem_Click(sender As Object, e As EventArgs) Handles errorDetailsMenuItem.Click
         ' Nothing also compares equal to "" here, so an unset allError reports success.
         If allError = "" Then
             MsgBox("Sucessfully All Query Run." & vbNewLine & "No Error..!", vbInformation)
@@ -326,33 +326,33 @@ Partial Public Class FrmAssist
         entrymain.ShowDialog()
     End Sub
 
-    Private Sub ToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles MenuItem7.Click
+    Private Sub successDetailsMenuItem_Click(sender As Object, e As EventArgs) Handles successDetailsMenuItem.Click
         MsgBox(allSucess.ToString)
     End Sub
 
-    Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles MenuItem2.Click
+    Private Sub syncLastYearMenuItem_Click(sender As Object, e As EventArgs) Handles syncLastYearMenuItem.Click
         ' Passes 1 where the current-year sync passes an empty string.
         Dim entrymain = New FormSync(True, 1)
 
         entrymain.ShowDialog()
     End Sub
 
-    Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles MenuItem1.Click
+    Private Sub syncCurrentYearMenuItem_Click(sender As Object, e As EventArgs) Handles syncCurrentYearMenuItem.Click
         Dim entrymain = New FormSync(True, "")
         entrymain.ShowDialog()
     End Sub
 
-    Private Sub MenuItem0_Click(sender As Object, e As EventArgs) Handles MenuItem0.Click
+    Private Sub openApplicationMenuItem_Click(sender As Object, e As EventArgs) Handles openApplicationMenuItem.Click
         Dim entrymain = New FormSync(False, "")
         entrymain.ShowDialog()
     End Sub
 
-    Private Sub MenuItem10_Click(sender As Object, e As EventArgs) Handles MenuItem10.Click
+    Private Sub downloadApplicationMenuItem_Click(sender As Object, e As EventArgs) Handles downloadApplicationMenuItem.Click
         Dim qrscreen = New Form_Qr
         qrscreen.ShowDialog()
     End Sub
 
-    Private Sub MenuItem11_Click(sender As Object, e As EventArgs) Handles MenuItem11.Click
+    Private Sub importExportMenuItem_Click(sender As Object, e As EventArgs) Handles importExportMenuItem.Click
         Dim importexport = New Online_Data_Import_Export
         importexport.ShowDialog()
     End Sub

@@ -16,10 +16,10 @@ Public Class TrayTests
         deserializedAssistDetails = New AssistHelp With {.gst = "24AAACT1234F1Z5", .runatstartup = False}
         Dim assistantJson = Path.Combine(Application.StartupPath, "ApplicationData", "Assistant.Json")
         Using tray As New FrmAssist
-            tray.MenuItem5.PerformClick()
+            tray.runAtStartupMenuItem.PerformClick()
             Assert.Equal(Application.ExecutablePath, Registry.CurrentUser.OpenSubKey(RunKey).GetValue("Online Assistant Evraro"))
             Assert.True(serializer.Deserialize(Of AssistHelp)(File.ReadAllText(assistantJson)).runatstartup)
-            tray.MenuItem5.PerformClick()
+            tray.runAtStartupMenuItem.PerformClick()
             Assert.Null(Registry.CurrentUser.OpenSubKey(RunKey).GetValue("Online Assistant Evraro"))
             Assert.False(serializer.Deserialize(Of AssistHelp)(File.ReadAllText(assistantJson)).runatstartup)
         End Using
@@ -30,9 +30,9 @@ Public Class TrayTests
         Dim intervalFile = Path.Combine(Application.StartupPath, "EnableInterval.txt")
         File.WriteAllText(intervalFile, "30")
         Using tray As New FrmAssist
-            tray.MenuItem4.Checked = True
+            tray.enableMenuItem.Checked = True
             tray.Timer1.Enabled = True
-            tray.MenuItem4.PerformClick()
+            tray.enableMenuItem.PerformClick()
             Assert.False(File.Exists(intervalFile))
             Assert.False(tray.Timer1.Enabled)
         End Using
@@ -45,7 +45,7 @@ Public Class TrayTests
         Dim shortcut = Path.Combine(desktop, "EvraroOnlineSync.lnk")
         File.Delete(shortcut)
         Using tray As New FrmAssist
-            tray.MenuItem3.PerformClick()
+            tray.createShortcutMenuItem.PerformClick()
         End Using
         Dim target = Application.StartupPath & "\AppAssist.exe"
         Assert.Contains("TargetPath=" & target, File.ReadAllLines(shortcut))
@@ -65,7 +65,7 @@ Public Class TrayTests
             Dim tray As New FrmAssist
             tray.Show()
             Assert.Equal(13, tray.cms.Items.Count)
-            Assert.True(tray.MenuItem5.Checked)
+            Assert.True(tray.runAtStartupMenuItem.Checked)
             Assert.Equal("Textile", [Type])
             Assert.Contains("COMP MAST -> Json File Created Sucessfully.", allSucess)
             Assert.True(tray.Timer1.Enabled)
