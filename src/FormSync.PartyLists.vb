@@ -217,17 +217,17 @@ Partial Public Class FormSync
         Dim O_List As List(Of Pu_Outstanding) = New List(Of Pu_Outstanding)
         For i = 0 To table.Rows.Count - 1 Step 1
             ' CStr throws on DBNull, so PARTY and TN must be filled in on every row.
-            Dim io = CStr(table.Rows(i)("PARTY"))
-            Dim ip = CStr(table.Rows(i)("TN"))
+            Dim partyName = CStr(table.Rows(i)("PARTY"))
+            Dim billType = CStr(table.Rows(i)("TN"))
             Dim _O_ListView As Pu_Outstanding = New Pu_Outstanding With {
             .PARTY = Convert.ToString(table.Rows(i)("PARTY").ToString.Trim),
-            .billDetails = Pu_O_GetBilllists(io, ip, table)
+            .billDetails = Pu_O_GetBilllists(partyName, billType, table)
            }
 
             ' Uniqueness is checked against the whole list, so these rows need not be sorted. The
             ' first row of a party wins, and only its TN decides which bills that entry carries. A
             ' details list is still built for every later row of the party and then discarded.
-            If Not O_List.Any(Function(c) c.PARTY = io.Trim) Then
+            If Not O_List.Any(Function(c) c.PARTY = partyName.Trim) Then
                 O_List.Add(_O_ListView)
             End If
 

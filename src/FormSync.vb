@@ -114,7 +114,7 @@ Partial Public Class FormSync
             ' Single quotes in the year are doubled so the value stays inside the quoted literal.
             ' The ORDER BY sets the order of the JSON array.
             CoInfo = QueryToDataTable("SELECT * FROM APP_VW_T_AGENCY_ORDER_STATUS  WHERE" & vbNewLine &
-                                "FROM_YEAR_INT = '" & Replace(CStr(ccc_from_year), "'", "''") & "'  ORDER BY CO_PATH,ORD_DATE,ENT_NO")
+                                "FROM_YEAR_INT = '" & Replace(ccc_from_year, "'", "''") & "'  ORDER BY CO_PATH,ORD_DATE,ENT_NO")
 
             Lbl_Progress.BeginInvoke(New Action(Sub()
                                                     Lbl_Progress.Text = "AGCY ORDER STATUS -> Data Table Reading.."
@@ -212,7 +212,7 @@ Partial Public Class FormSync
             "INNER JOIN dbo.MST_AC_MAST AS C ON A.CO_PATH = C.CO_PATH AND A.AC_CODE = C.AC_CODE" & vbNewLine &
             "INNER JOIN dbo.MST_AC_MAST AS E ON A.CO_PATH = E.CO_PATH AND A.SUP_CODE = E.AC_CODE" & vbNewLine &
             "INNER JOIN dbo.J_COMPANY AS Z ON A.CO_PATH = Z.CO_PATH" & vbNewLine &
-            "WHERE Z.FROM_YEAR_INT = '" & Replace(CStr(ccc_from_year), "'", "''") & "'  ORDER BY A.ENT_NO,A.SRAL_NO ")
+            "WHERE Z.FROM_YEAR_INT = '" & Replace(ccc_from_year, "'", "''") & "'  ORDER BY A.ENT_NO,A.SRAL_NO ")
             Lbl_Progress.BeginInvoke(New Action(Sub()
                                                     Lbl_Progress.Text = "AGCY BILLREC -> Data Table Reading.."
                                                 End Sub))
@@ -290,7 +290,7 @@ Partial Public Class FormSync
             Dim CoInfo As DataTable
             CoInfo = QueryToDataTable("SELECT ENT_NO,CO_PATH,NCBILL_NO,FROM_YEAR_INT as FROM_YEAR,SR_NO,ITEM,IT_RATE,IT_QTY,IT_CUT,IT_PCS,IT_FLD,HSN_CODE,IT_QTY1," & vbNewLine &
                                "IT_AMOUNT,TR_CODE FROM APP_EVRARO_VW_T_AGENCY_DETAIL WHERE" & vbNewLine &
-                               "FROM_YEAR_INT = '" & Replace(CStr(ccc_from_year), "'", "''") & "'  ORDER BY TR_CODE,CO_PATH,ENT_NO,SR_NO ")
+                               "FROM_YEAR_INT = '" & Replace(ccc_from_year, "'", "''") & "'  ORDER BY TR_CODE,CO_PATH,ENT_NO,SR_NO ")
 
             Lbl_Progress.BeginInvoke(New Action(Sub()
                                                     Lbl_Progress.Text = "AGCY DET -> Data Table Reading.."
@@ -367,7 +367,7 @@ Partial Public Class FormSync
             Dim CoInfo As DataTable
             ' Only companies for the selected year are checked, so the choice of view follows that
             ' year alone.
-            CoInfo = QueryToDataTable("SELECT  * from J_COMPANY WHERE FROM_YEAR_INT= '" & Replace(CStr(ccc_from_year), "'", "''") & "'")
+            CoInfo = QueryToDataTable("SELECT  * from J_COMPANY WHERE FROM_YEAR_INT= '" & Replace(ccc_from_year, "'", "''") & "'")
             Dim View_Name As String = "APP_EVRARO_VW_OS_AGENCY_ALL"
 
             ' Any company row for the year with a non-empty GST number switches to the newer view,
@@ -391,7 +391,7 @@ Partial Public Class FormSync
             ' gives 20.
             USQUERY = "SELECT  OLD_NEW,CO_PATH,ENT_NO,FROM_YEAR_INT,SRAL_NO,NCBILL_NO,SUPPLIER,BUYER,NCBILL_NO,BILL_DATE,LR_NO,TAXABLE_AMT," & vbNewLine &
                 "NET_TOT,PAID_AMT,DISC_AMT, SALERTN_AMT,BAL_AMT,DATEDIFF(day,BILL_DATE,'" & Replace(Me.EndReportDate.ToString.Substring(0, 10), "'", "''") & "') As OS_DAYS FROM " & View_Name & " WHERE " & vbNewLine &
-                "FROM_YEAR_INT = '" & Replace(CStr(ccc_from_year), "'", "''") & "' and BUYER <> '' AND BAL_AMT<>0 ORDER BY BUYER,BILL_DATE,SRAL_NO"
+                "FROM_YEAR_INT = '" & Replace(ccc_from_year, "'", "''") & "' and BUYER <> '' AND BAL_AMT<>0 ORDER BY BUYER,BILL_DATE,SRAL_NO"
             CoInfo = QueryToDataTable(USQUERY)
             Lbl_Progress.BeginInvoke(New Action(Sub()
                                                     Lbl_Progress.Text = "AGCY OUTSTNDING -> Data Table Reading.."
@@ -470,7 +470,7 @@ Partial Public Class FormSync
             Dim CoInfo As DataTable
             CoInfo = QueryToDataTable("SELECT SR_NO, AC_CODE,AC_NAME,ENT_NO,FROM_YEAR_INT as FROM_YEAR,CO_PATH,CO_SHORT,BOOK as BOOK_NAME,NCBILL_NO,REMARK_1,REMARK_2,DR_AMOUNT,CR_AMOUNT, " & vbNewLine &
             "CO_SHORT,ENT_NO,PEND,ENT_DATE,TR_TYPE,ACC_PAY,TR_CODE,CHQ_DD_NO  FROM APP_VW_T_AGENCY_TRANDATA WHERE" & vbNewLine &
-                                      "FROM_YEAR_INT = '" & Replace(CStr(ccc_from_year), "'", "''") & "' and AC_CODE <> 0 AND(DR_AMOUNT <> 0 OR CR_AMOUNT <> 0)  ORDER BY AC_NAME,ENT_DATE ")
+                                      "FROM_YEAR_INT = '" & Replace(ccc_from_year, "'", "''") & "' and AC_CODE <> 0 AND(DR_AMOUNT <> 0 OR CR_AMOUNT <> 0)  ORDER BY AC_NAME,ENT_DATE ")
 
             Lbl_Progress.BeginInvoke(New Action(Sub()
                                                     Lbl_Progress.Text = "AGCY LEDGER -> Data Table Reading.."

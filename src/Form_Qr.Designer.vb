@@ -25,7 +25,7 @@ Partial Class Form_Qr
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Form_Qr))
         Me.PictureBox1 = New System.Windows.Forms.PictureBox()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.Btn_Sync = New System.Windows.Forms.Button()
+        Me.Btn_Exit = New System.Windows.Forms.Button()
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -50,19 +50,19 @@ Partial Class Form_Qr
         Me.Label1.Text = "Download Avaliable For Android Only"
         Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
-        'Btn_Sync
+        'Btn_Exit
         '
-        Me.Btn_Sync.BackColor = System.Drawing.Color.Khaki
-        Me.Btn_Sync.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Zoom
-        Me.Btn_Sync.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Btn_Sync.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.Btn_Sync.ImageAlign = System.Drawing.ContentAlignment.TopCenter
-        Me.Btn_Sync.Location = New System.Drawing.Point(113, 203)
-        Me.Btn_Sync.Name = "Btn_Sync"
-        Me.Btn_Sync.Size = New System.Drawing.Size(80, 31)
-        Me.Btn_Sync.TabIndex = 23
-        Me.Btn_Sync.Text = "&Exit"
-        Me.Btn_Sync.UseVisualStyleBackColor = False
+        Me.Btn_Exit.BackColor = System.Drawing.Color.Khaki
+        Me.Btn_Exit.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Zoom
+        Me.Btn_Exit.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Btn_Exit.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Btn_Exit.ImageAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.Btn_Exit.Location = New System.Drawing.Point(113, 203)
+        Me.Btn_Exit.Name = "Btn_Exit"
+        Me.Btn_Exit.Size = New System.Drawing.Size(80, 31)
+        Me.Btn_Exit.TabIndex = 23
+        Me.Btn_Exit.Text = "&Exit"
+        Me.Btn_Exit.UseVisualStyleBackColor = False
         '
         'Form_Qr
         '
@@ -70,7 +70,7 @@ Partial Class Form_Qr
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.GradientActiveCaption
         Me.ClientSize = New System.Drawing.Size(310, 258)
-        Me.Controls.Add(Me.Btn_Sync)
+        Me.Controls.Add(Me.Btn_Exit)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.PictureBox1)
         Me.ForeColor = System.Drawing.SystemColors.ControlText
@@ -86,5 +86,5 @@ Partial Class Form_Qr
 
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents Btn_Sync As System.Windows.Forms.Button
+    Friend WithEvents Btn_Exit As System.Windows.Forms.Button
 End Class

@@ -8,7 +8,7 @@ Public Class Form_Qr
         Dim y As Integer = Screen.PrimaryScreen.WorkingArea.Height - Me.Height
         Me.Location = New Point(x, y)
     End Sub
-    Private Sub Btn_Sync_Click(sender As Object, e As EventArgs) Handles Btn_Sync.Click
+    Private Sub Btn_Exit_Click(sender As Object, e As EventArgs) Handles Btn_Exit.Click
         Me.Close()
 
     End Sub

@@ -146,7 +146,7 @@ Partial Public Class FrmAssist
         If File.Exists(paths) Then
             enableMenuItem.Checked = True
             If File.Exists(paths) Then
-                Dim x As String = File.ReadAllText(Application.StartupPath & "\EnableInterval.txt").ToString()
+                Dim x As String = File.ReadAllText(Application.StartupPath & "\EnableInterval.txt")
                 enableMenuItem.Text = "Enter Interval In " + x + " Minutes"
                 If Integer.TryParse(x, IntervalMinutes) Then
                     IntervalMinutes = x
@@ -317,7 +317,7 @@ Partial Public Class FrmAssist
         If allError = "" Then
             MsgBox("Sucessfully All Query Run." & vbNewLine & "No Error..!", vbInformation)
         Else
-            MsgBox(allError.ToString, vbExclamation)
+            MsgBox(allError, vbExclamation)
         End If
     End Sub
 
@@ -327,7 +327,7 @@ Partial Public Class FrmAssist
     End Sub
 
     Private Sub successDetailsMenuItem_Click(sender As Object, e As EventArgs) Handles successDetailsMenuItem.Click
-        MsgBox(allSucess.ToString)
+        MsgBox(allSucess)
     End Sub
 
     Private Sub syncLastYearMenuItem_Click(sender As Object, e As EventArgs) Handles syncLastYearMenuItem.Click

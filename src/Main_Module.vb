@@ -91,7 +91,7 @@ Module Main_Module
             Return True
         Catch
             Try
-                Return New Ping().Send("google.com", 1000, New Byte(31) {}, New PingOptions()).Status = IPStatus.[Success]
+                Return New Ping().Send("google.com", 1000, New Byte(31) {}, New PingOptions()).Status = IPStatus.Success
             Catch
                 Return False
             End Try
@@ -101,7 +101,6 @@ Module Main_Module
         ' Only the first ten characters are read, and they must be exactly dd/MM/yyyy. Shorter
         ' input or any other layout throws.
         Dim fromDate As Date = DateTime.ParseExact(documentDate.Substring(0, 10), "dd/MM/yyyy", Nothing)
-        Dim fromYear As Integer
         Dim financial_year As String
 
         If fromDate.Month >= 4 AndAlso fromDate.Month <= 12 Then
@@ -127,7 +126,6 @@ Module Main_Module
 
     Public Function GetFinancialDates(documentDate As String) As Tuple(Of String, String)
         Dim fromDate As Date = DateTime.ParseExact(documentDate.Substring(0, 10), "dd/MM/yyyy", Nothing)
-        Dim fromYear As Integer
         Dim financial_year As String
 
         If fromDate.Month >= 4 AndAlso fromDate.Month <= 12 Then
@@ -223,9 +221,8 @@ Module Main_Module
     ''' it.
     ''' </summary>
     Public Function SendRequestToServer(gstin, mono, pass) As String
-        ' 3072 is the numeric value of the TLS 1.2 setting. The setting is process-wide and
-        ' applies to every later web request, not only this one.
-        ServicePointManager.SecurityProtocol = 3072 'SecurityProtocolType.Tls12
+        ' The setting is process-wide and applies to every later web request, not only this one.
+        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
         Dim request As HttpWebRequest = WebRequest.Create(ServerUrl + "checkforuserregister.php")
         request.Method = "POST"
         request.ContentType = "application/x-www-form-urlencoded"

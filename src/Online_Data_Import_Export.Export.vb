@@ -11,8 +11,8 @@ Partial Public Class Online_Data_Import_Export
     Private Sub Btn_Generate_Click(sender As Object, e As EventArgs) Handles Btn_Generate.Click
 
         'GRID ALREADY FILLED WITH DATA-ONLY SELECTING CHECKBOX AND IMPORTING 
-        Dim asd = "Export Data To Evraro..?" & vbCrLf
-        If MessageBox.Show("Do You Want To Export Data To Evraro..??", asd, MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
+        Dim caption = "Export Data To Evraro..?" & vbCrLf
+        If MessageBox.Show("Do You Want To Export Data To Evraro..??", caption, MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
             DataGridView1.EndEdit()
             '----------------------------------------frmSlipEntryROLL Save and update
 
@@ -97,11 +97,11 @@ Partial Public Class Online_Data_Import_Export
 
 
                     dt = QueryToDataTable("SELECT ITEM_CODE FROM MST_IT_MAST WHERE CO_PATH = '" & Co_Path & "' AND ITEM_NAME='" & Replace(getItem, "'", "''") & "'")
-                    Dim iTEM_CODE As String
+                    Dim ITEM_CODE As String
                     If dt.Rows.Count > 0 Then
-                        iTEM_CODE = Val(dt.Rows(0).Item("ITEM_CODE").ToString)
+                        ITEM_CODE = Val(dt.Rows(0).Item("ITEM_CODE").ToString)
                     Else
-                        iTEM_CODE = 0
+                        ITEM_CODE = 0
                     End If
 
 
@@ -131,11 +131,11 @@ Partial Public Class Online_Data_Import_Export
                     SV.T_CCHLN_NO = ""
                     SV.T_SGC = "F"
                     SV.T_ORD_NO = ""
-                    SV.T_BILL_DATE = getBillDate.Substring(0, 10).ToString
-                    SV.T_CHLN_DATE = getBillDate.Substring(0, 10).ToString
-                    SV.T_ORD_DATE = getBillDate.Substring(0, 10).ToString
-                    SV.T_LR_DATE = getBillDate.Substring(0, 10).ToString
-                    SV.T_DUE_DATE = getBillDate.Substring(0, 10).ToString
+                    SV.T_BILL_DATE = getBillDate.Substring(0, 10)
+                    SV.T_CHLN_DATE = getBillDate.Substring(0, 10)
+                    SV.T_ORD_DATE = getBillDate.Substring(0, 10)
+                    SV.T_LR_DATE = getBillDate.Substring(0, 10)
+                    SV.T_DUE_DATE = getBillDate.Substring(0, 10)
                     SV.T_HASTE = getHaste
                     SV.T_TR_CODE = 101
                     SV.T_DL_CODE = 0
@@ -182,7 +182,7 @@ Partial Public Class Online_Data_Import_Export
 
                     Dgv1.Rows.Clear()
                     Dgv1.Rows.Add()
-                    Dgv1("col_item_cd", 0).Value = iTEM_CODE
+                    Dgv1("col_item_cd", 0).Value = ITEM_CODE
                     Dgv1("col_rem1", 0).Value = ""
                     Dgv1("col_rem2", 0).Value = ""
                     Dgv1("col_rem3", 0).Value = ""
@@ -296,7 +296,6 @@ Partial Public Class Online_Data_Import_Export
                     Dgv1.Columns.Add(column)
                 Next
 
-                Dim Itbale As String
 
                 Dim allSaved As Boolean = True
                 For Each R As DataGridViewRow In DataGridView1.Rows
@@ -414,11 +413,11 @@ Partial Public Class Online_Data_Import_Export
                     SLSV.T_CCHLN_NO = ""
                     SLSV.T_NCCHLN_NO = getOrderno
                     SLSV.T_ORD_NO = getOrderno
-                    SLSV.T_BILL_DATE = getBillDate.Substring(0, 10).ToString
-                    SLSV.T_CHLN_DATE = getBillDate.Substring(0, 10).ToString
-                    SLSV.T_ORD_DATE = getBillDate.Substring(0, 10).ToString
-                    SLSV.T_LR_DATE = getBillDate.Substring(0, 10).ToString
-                    SLSV.T_DUE_DATE = getBillDate.Substring(0, 10).ToString
+                    SLSV.T_BILL_DATE = getBillDate.Substring(0, 10)
+                    SLSV.T_CHLN_DATE = getBillDate.Substring(0, 10)
+                    SLSV.T_ORD_DATE = getBillDate.Substring(0, 10)
+                    SLSV.T_LR_DATE = getBillDate.Substring(0, 10)
+                    SLSV.T_DUE_DATE = getBillDate.Substring(0, 10)
                     SLSV.T_HASTE = ""
                     SLSV.T_DOLLAR_RATE = "0.00"
                     SLSV.T_BRKCOMMI_PER = "0.00"
@@ -522,7 +521,6 @@ Partial Public Class Online_Data_Import_Export
                     For Each product As Product In allProducts
                         Dim itemName = product.product
                         dt = QueryToDataTable("SELECT ITEM_CODE FROM MST_IT_MAST WHERE CO_PATH = '" & Co_Path & "' AND ITEM_NAME='" & Replace(itemName, "'", "''") & "'")
-                        Dim ITEM_codE As String
                         If dt.Rows.Count > 0 Then
                             getItemCode = Val(dt.Rows(0).Item("ITEM_CODE").ToString)
                         Else
@@ -615,7 +613,7 @@ Partial Public Class Online_Data_Import_Export
                         request.Method = "POST"
                         request.ContentType = "application/x-www-form-urlencoded"
 
-                        Dim postData As String = "dbid=" + CStr(R.Cells("DbId").Value).ToString
+                        Dim postData As String = "dbid=" + CStr(R.Cells("DbId").Value)
                         Dim byteData() As Byte = Encoding.ASCII.GetBytes(postData)
 
                         lbl_Status.BeginInvoke(Sub()
@@ -734,7 +732,6 @@ Partial Public Class Online_Data_Import_Export
                     Dgv1.Columns.Add(column)
                 Next
 
-                Dim Itbale As String
 
                 Dim allSaved As Boolean = True
                 For Each R As DataGridViewRow In DataGridView1.Rows
@@ -898,7 +895,6 @@ Partial Public Class Online_Data_Import_Export
                         For Each Product As Product In allProducts
                             Dim itemName = Product.product
                             dt = QueryToDataTable("SELECT ITEM_CODE FROM MST_IT_MAST WHERE CO_PATH = '" & Co_Path & "' AND ITEM_NAME='" & Replace(itemName, "'", "''") & "'")
-                            Dim ITEM_codE As String
                             If dt.Rows.Count > 0 Then
                                 getItemCode = Val(dt.Rows(0).Item("ITEM_CODE").ToString)
                             Else
@@ -919,16 +915,16 @@ Partial Public Class Online_Data_Import_Export
 
                             Dim gettot_gst_a As String = 0
 
-                            Dim uNITcD As Integer
+                            Dim UNIT_CODE As Integer
                             If combounit.SelectedItem = "Pcs" Then
                                 getItemQty = Product.quantities
-                                uNITcD = 1
+                                UNIT_CODE = 1
                             ElseIf combounit.SelectedItem = "Mtrs" Then
                                 getItemPcs = Product.quantities
-                                uNITcD = 2
+                                UNIT_CODE = 2
                             ElseIf combounit.SelectedItem = "Kgs" Then
                                 getItemKgs = Product.quantities
-                                uNITcD = 3
+                                UNIT_CODE = 3
                             End If
                             If Co_State_Code = gstatecode Then
                                 getsgst_p = a
@@ -954,7 +950,7 @@ Partial Public Class Online_Data_Import_Export
                             sql1 = "insert into I_SL_ORD_IT "
                             sql1 += vbLf & "       (co_path              ,ent_no   ,tr_code                     ,tr_type,sr_no      ,ncbill_no    ,bill_date        ,item_code              ,it_disc1     ,it_disc2,it_disc3,it_disc4,it_disc5,it_disc6,it_fld,it_cut ,it_pcs       ,it_qty      ,it_qty1          ,it_kgs     ,it_rate                   ,it_mrp      ,unit_code            ,it_amount                   ,disc_per1           ,disc_amt1      ,disc_per2    ,disc_amt2  ,vat_per1 ,vat_amt1      ,sgc        ,iss_pcs  ,iss_qty     ,stk_pcs                   ,stk_qty             ,STOCK_CP  ,RD_RATE1   ,RD_AMT1       ,DIS_PER1       ,DIS_AMT1        ,DIS_PER2         ,DIS_AMT2  ,ADD_PER1  ,ADD_AMT1,SGST_P                       ,SGST_A           ,CGST_P           ,CGST_A            ,IGST_P         ,IGST_A         ,TOT_GST_P        ,TOT_GST_A             ,IT_ADLS       ,IT_TAXABLE                                ,IT_ROUND         ,IT_FINAL                                            ,it_bale          )"
                             sql1 += vbLf & " values(@co_path," & getNtNo & ",0,'SL'" & "    ," & i2 + 1 & ",@ncbill_no,@bill_date," & Val(getItemCode) & ",@it_disc1,'','','','','',"
-                            sql1 += Val(0) & "," & Val(0) & "," & Val(getItemQty) & "," & Val(getItemPcs) & "," & Val(0) & "," & Val(getItemKgs) & "," & Val(Product.price) & "," & Val(0) & "," & Val(uNITcD) & "," & Val(Product.lossProfit) & "," & Val(0) & "," & Val(0) & ","
+                            sql1 += Val(0) & "," & Val(0) & "," & Val(getItemQty) & "," & Val(getItemPcs) & "," & Val(0) & "," & Val(getItemKgs) & "," & Val(Product.price) & "," & Val(0) & "," & Val(UNIT_CODE) & "," & Val(Product.lossProfit) & "," & Val(0) & "," & Val(0) & ","
                             sql1 += Val(0) & "," & Val(0) & "," & Val(0) & "," & Val(0) & ",'',"
                             sql1 += Val(0) & "," & Val(0) & "," & Val(getItemQty) - Val(0) & "," & Val(getItemPcs) - Val(0) & ",'P'," & Val(0) & "," & Val(0) & "," & Val(0) & "," & Val(0) & "," & Val(0) & "," & Val(0) & "," & Val(0) & "," & Val(0) & "," & Val(getsgst_p) & "," & Val(getsgst_a) & "," & Val(getcgst_p) & "," & Val(getcgst_a) & "," & Val(getigst_p) & "," & Val(getigst_a) & "," & Val(gettot_gst_p) & "," & Val(gettot_gst_a) & "," & Val(0) & "," & Val(Product.lossProfit) & "," & Val(0) & "," & Val(0) & "," & Val(0) & ")"
                             cmd.Parameters("@it_disc1").Value = If(Product.productdesc, "")
@@ -968,7 +964,7 @@ Partial Public Class Online_Data_Import_Export
                         request.Method = "POST"
                         request.ContentType = "application/x-www-form-urlencoded"
 
-                        Dim postData As String = "dbid=" + CStr(R.Cells("DbId").Value).ToString
+                        Dim postData As String = "dbid=" + CStr(R.Cells("DbId").Value)
                         Dim byteData() As Byte = Encoding.ASCII.GetBytes(postData)
 
                         lbl_Status.BeginInvoke(Sub()

@@ -1,5 +1,5 @@
 ''' <summary>
-''' String properties start as Nothing, unlike the empty strings above.
+''' String properties start as Nothing.
 ''' </summary>
 Public Class Product
     Property product As String

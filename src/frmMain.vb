@@ -31,17 +31,17 @@ Public Class frmMain
                         Dim sreader As New StreamReader(fs)
                         sreader.BaseStream.Seek(0, SeekOrigin.Begin)
                         sreader.Peek()
-                        txt_server_name.Text = sreader.ReadLine.ToString.Substring(11)
+                        txt_server_name.Text = sreader.ReadLine.Substring(11)
                         sreader.Peek()
-                        txt_db_name.Text = sreader.ReadLine.ToString.Substring(3)
+                        txt_db_name.Text = sreader.ReadLine.Substring(3)
                         sreader.Peek()
                         ' The third line is read only to move past it, but Substring(3) still throws
                         ' if that line has fewer than 3 characters.
-                        sreader.ReadLine.ToString.Substring(3)
+                        sreader.ReadLine.Substring(3)
                         sreader.Peek()
-                        txt_user_name.Text = sreader.ReadLine.ToString.Substring(5)
+                        txt_user_name.Text = sreader.ReadLine.Substring(5)
                         sreader.Peek()
-                        txt_password.Text = sreader.ReadLine.ToString.Substring(5)
+                        txt_password.Text = sreader.ReadLine.Substring(5)
                         sreader.Peek()
                         fs.Close()
                         fs.Dispose()
@@ -70,14 +70,14 @@ Public Class frmMain
             ' Any reply containing "error" anywhere counts as a failure. Every other reply must
             ' deserialize as UserDetails.
             If httpBack.Contains("error") Then
-                MsgBox("Problem In Server Configuration.." & vbNewLine & "Kindly Check Online Website Registration Or Password Or Mobile No Or Gstin" & vbNewLine & httpBack.ToString)
+                MsgBox("Problem In Server Configuration.." & vbNewLine & "Kindly Check Online Website Registration Or Password Or Mobile No Or Gstin" & vbNewLine & httpBack)
             Else
 
                 deserializedUserDetails = New UserDetails
                 ' A reply that is not JSON, or lacks user or any of these values, is reported as a
                 ' server problem, and UserDetails.Json is written only once they are all read.
                 Try
-                    deserializedUserDetails = serializer.Deserialize(Of UserDetails)(httpBack.ToString)
+                    deserializedUserDetails = serializer.Deserialize(Of UserDetails)(httpBack)
                     Me.Refresh()
                     CompName = deserializedUserDetails.user.comp.ToString
                     ExpiryDate = deserializedUserDetails.user.expirydate.ToString
@@ -86,7 +86,7 @@ Public Class frmMain
                     Status = deserializedUserDetails.user.status.ToString
                     [Type] = deserializedUserDetails.user.type.ToString
                 Catch ex As Exception
-                    MsgBox("Problem In Server Configuration.." & vbNewLine & httpBack.ToString)
+                    MsgBox("Problem In Server Configuration.." & vbNewLine & httpBack)
                     Exit Sub
                 End Try
                 File.WriteAllText(Application.StartupPath & "/ApplicationData//UserDetails.Json", Newtonsoft.Json.JsonConvert.SerializeObject(deserializedUserDetails, Newtonsoft.Json.Formatting.Indented))
@@ -98,7 +98,7 @@ Public Class frmMain
             Exit Sub
         End If
     End Sub
-    Private Sub LinkLabel1_MouseEnter(sender As Object, e As EventArgs) Handles LinkLabel1.MouseHover
+    Private Sub LinkLabel1_MouseHover(sender As Object, e As EventArgs) Handles LinkLabel1.MouseHover
         ToolTip1.SetToolTip(LinkLabel1, "Click To Go Online Register")
         ToolTip1.IsBalloon = True
     End Sub
@@ -142,7 +142,7 @@ Public Class frmMain
         ToolTip1.IsBalloon = True
         ToolTip1.SetToolTip(txtpass, "Click To Enter Password That Set On website")
     End Sub
-    Private Sub Button1_MouseHover(sender As Object, e As EventArgs) Handles Button2.MouseHover
+    Private Sub Button2_MouseHover(sender As Object, e As EventArgs) Handles Button2.MouseHover
         ToolTip1.IsBalloon = True
         ToolTip1.SetToolTip(Button2, "Click To Save Assistant.Json File ")
     End Sub
