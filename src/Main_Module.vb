@@ -59,7 +59,7 @@ Module Main_Module
     Public allSucess As String = ""
     Public TableName As String
     Public TABLE_NAME_DTL As String
-    Public TABLE_TRAN_DATa As String = "T_TRANDATA"
+    Public TABLE_TRAN_DATA As String = "T_TRANDATA"
 
     Public Co_Path As String
     Public Co_Code As String
@@ -346,7 +346,6 @@ Module Main_Module
     ''' been shown in a message box.
     ''' </summary>
     Public Function SaveData_ROLL_SALESEntry(objAddress As Obj_T_Sales, P_Dgv As DataGridView) As Integer
-        Dim dt_Detail_Table As DataTable = Nothing
         Dim dt_Main_Table As DataTable = Nothing
         Dim bill_no As String
         Dim bil_dt As String
@@ -365,8 +364,6 @@ Module Main_Module
             Dim drMain As DataRow
 
             drMain = dt_Main_Table.NewRow()
-            Dim Trcode As Integer = 0
-            Trcode = objAddress.T_TR_CODE
 
             bill_no = objAddress.T_NCBILL_NO
             bil_dt = objAddress.T_BILL_DATE
@@ -678,7 +675,6 @@ Module Main_Module
 
         Dim cStockCP As String = "P"
         Dim DtAdj As DataTable
-        DtAdj = New DataTable
         ' The sum of adjust minus tot_disc in t_cash_rpd against this new entry number is compared
         ' with the net total. When no rows match, SUM yields NULL, which reads back as an empty
         ' string and Val turns into 0. So the pend flag becomes 'C' only when the adjustments
@@ -711,7 +707,7 @@ Module Main_Module
         If objAddress.T_NET_TOT <> 0 Then
             Try
 
-                dt_TranData_Table = QueryToDataTable("select * from " & TABLE_TRAN_DATa & " where 1 = 0")
+                dt_TranData_Table = QueryToDataTable("select * from " & TABLE_TRAN_DATA & " where 1 = 0")
 
                 ' Row 0 debits the party with the full net total and carries the pend flag worked
                 ' out above. Row 1 is its contra and credits the sales account with TRNAmt.
@@ -1043,7 +1039,7 @@ Module Main_Module
             If P_Dt_Detail_Table IsNot Nothing Then sqlDa.Update(P_Dt_Detail_Table)
 
             vcmd.CommandType = CommandType.Text
-            vcmd.CommandText = "select * from " & TABLE_TRAN_DATa & ""
+            vcmd.CommandText = "select * from " & TABLE_TRAN_DATA & ""
             sqlDa = New SqlDataAdapter(vcmd)
             SqlCB = New SqlCommandBuilder(sqlDa)
             If P_Dt_TranData_Table IsNot Nothing Then sqlDa.Update(P_Dt_TranData_Table)
@@ -1087,7 +1083,6 @@ Module Main_Module
     ''' rows are written. Returns 1 on success and 0 on failure.
     ''' </summary>
     Public Function SaveData_ROLL_SlipEntry(objAddress As Obj_I_Sl_Challan, P_Dgv As DataGridView) As Integer
-        Dim dt_Detail_Table As DataTable = Nothing
         Dim dt_Main_Table As DataTable = Nothing
         Dim Trcode As Integer = 0
         Dim nBILL_NO As String
@@ -1383,7 +1378,7 @@ Module Main_Module
     ''' </summary>
     Public Sub writeError(val As String)
         Try
-            Dim js As String = " " & ChrW(10) & val
+            Dim js As String = " " & vbLf & val
             allError += js
         Catch ex As Exception
         End Try
@@ -1393,7 +1388,7 @@ Module Main_Module
     ''' </summary>
     Public Sub writeSucessMsg(val As String)
         Try
-            Dim js As String = " " & ChrW(10) & val
+            Dim js As String = " " & vbLf & val
             allSucess += js
         Catch ex As Exception
         End Try
