@@ -297,7 +297,7 @@ Partial Public Class FormSync
             ' Only FROM_YEAR_INT is trimmed. The other fields keep any padding stored in the view.
             Dim _ro As New DASHBOARDDATA() With
             {
-                .FRM = Convert.ToString(table.Rows(i)("FROM_YEAR_INT").ToString().Trim()),
+                .FRM = table.Rows(i)("FROM_YEAR_INT").ToString().Trim(),
                 .COP = Convert.ToString(table.Rows(i)("CO_PATH")),
                 .BOOK = Convert.ToString(table.Rows(i)("BOOK")),
                 .BOOKTYP = Convert.ToString(table.Rows(i)("BOOKTYPE")),
@@ -318,7 +318,7 @@ Partial Public Class FormSync
         For i As Integer = 0 To table.Rows.Count - 1
             Dim _ro As New TRANSPORTDATA() With
             {
-                .FRM = Convert.ToString(table.Rows(i)("FROM_YEAR_INT").ToString().Trim()),
+                .FRM = table.Rows(i)("FROM_YEAR_INT").ToString().Trim(),
                 .COP = Convert.ToString(table.Rows(i)("CO_PATH")),
                 .TRC = Convert.ToString(table.Rows(i)("TRNS_CODE")),
                 .TRN = Convert.ToString(table.Rows(i)("TRNS_NAME")),
@@ -340,7 +340,7 @@ Partial Public Class FormSync
         For i As Integer = 0 To table.Rows.Count - 1
             Dim _ro As New SLIPDATA() With
             {
-                .ENT = Convert.ToString(table.Rows(i)("ENT").ToString().Trim()),
+                .ENT = table.Rows(i)("ENT").ToString().Trim(),
                 .COP = Convert.ToString(table.Rows(i)("COP")),
                 .YR = Convert.ToString(table.Rows(i)("YR")),
                 .PARTY = Convert.ToString(table.Rows(i)("PARTY")),
@@ -370,11 +370,11 @@ Partial Public Class FormSync
         For i As Integer = 0 To table.Rows.Count - 1
             Dim _ro As New BALANCESHEET() With
             {
-                .FRM = Convert.ToString(table.Rows(i)("FROM_YEAR_INT").ToString().Trim()),
+                .FRM = table.Rows(i)("FROM_YEAR_INT").ToString().Trim(),
                 .COP = Convert.ToString(table.Rows(i)("CO_PATH")),
                 .ACC = Convert.ToString(table.Rows(i)("AC_CODE")),
                 .A_L = Convert.ToString(table.Rows(i)("ASS_LIB")),
-                .GH = Convert.ToString(table.Rows(i)("GRAC_HEAD").ToString().Trim()),
+                .GH = table.Rows(i)("GRAC_HEAD").ToString().Trim(),
                 .ACN = Convert.ToString(table.Rows(i)("AC_NAME")),
                 .BLA = Convert.ToString(table.Rows(i)("BAL_AMT")),
                 .LIA = Convert.ToString(table.Rows(i)("LIB_AMT")),
@@ -394,11 +394,11 @@ Partial Public Class FormSync
         For i As Integer = 0 To table.Rows.Count - 1
             Dim _ro As New PROFITLOSS() With
             {
-                .FRM = Convert.ToString(table.Rows(i)("FROM_YEAR_INT").ToString().Trim()),
+                .FRM = table.Rows(i)("FROM_YEAR_INT").ToString().Trim(),
                 .COP = Convert.ToString(table.Rows(i)("CO_PATH")),
                 .ACC = Convert.ToString(table.Rows(i)("AC_CODE")),
                 .A_L = Convert.ToString(table.Rows(i)("ASS_LIB")),
-                .GH = Convert.ToString(table.Rows(i)("GRAC_HEAD").ToString().Trim()),
+                .GH = table.Rows(i)("GRAC_HEAD").ToString().Trim(),
                 .ACN = Convert.ToString(table.Rows(i)("AC_NAME")),
                 .EXA = Convert.ToString(table.Rows(i)("EXP_AMT")),
                 .INA = Convert.ToString(table.Rows(i)("INC_AMT"))
@@ -484,7 +484,7 @@ Partial Public Class FormSync
             ' Passing i makes billDetails hold exactly the same row that COP and ENT came from.
             Dim _ro As New CHLTRN() With
             {
-                .COP = Convert.ToString(table.Rows(i)("COP").ToString().Trim()),
+                .COP = table.Rows(i)("COP").ToString().Trim(),
                 .ENT = Convert.ToString(table.Rows(i)("ENT")),
                 .billDetails = C_GetBilllists(i, table)
             }

@@ -170,7 +170,7 @@ FROM_YEAR_INT = '" + ccc_from_year + "' AND BUYER <> '' ORDER BY BUYER,BILL_DATE
             ' One entry is built per row rather than per buyer. The ORDER BY on BUYER only keeps a
             ' buyer's entries next to each other.
             Dim customer As New EVRARO_AG_BLS() With {
-               .BUY = Convert.ToString(table.Rows(x)("BUY").ToString().Trim()),
+               .BUY = table.Rows(x)("BUY").ToString().Trim(),
                .billDetails = AGCYBLS_GetBilllists(x, table)
             }
 
@@ -250,7 +250,7 @@ FROM APP_VW_T_AGENCY_CASH_MN where FROM_YEAR_INT = '" + ccc_from_year + "' AND B
 
         For x As Integer = 0 To table.Rows.Count - 1 Step 1
             Dim customer As New EVRARO_AG_COMM() With {
-               .PARTY = Convert.ToString(table.Rows(x)("BUY").ToString().Trim()),
+               .PARTY = table.Rows(x)("BUY").ToString().Trim(),
                .billDetails = AGCYCOMMIRPT_GetBilllists(x, table)
             }
 
@@ -385,7 +385,7 @@ INNER JOIN J_COMPANY J ON A.CO_PATH = J.CO_PATH WHERE J.FROM_YEAR_INT=" + ccc_fr
         For x As Integer = 0 To table.Rows.Count - 1 Step 1
             Dim customer As New SERIES() With {
                .ATP = Convert.ToString(table.Rows(x)("ATP")),
-               .NM = Convert.ToString(table.Rows(x)("NM").ToString().Trim())
+               .NM = table.Rows(x)("NM").ToString().Trim()
             }
 
 

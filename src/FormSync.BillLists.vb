@@ -16,18 +16,18 @@ Partial Public Class FormSync
         Dim objlist = New List(Of BLS_BillDetail)
         ' Single quotes are doubled so that a party such as "A & B's" becomes 'A & B''s' inside
         ' the DataTable.Select filter, instead of ending the string literal early.
-        Dim foundRows() = dt.Select("PARTY = '" & PARTY.ToString().Replace("'", "''") & "'")
+        Dim foundRows() = dt.Select("PARTY = '" & PARTY.Replace("'", "''") & "'")
         For Each row In foundRows
             ' Convert.ToInt32 throws InvalidCastException on a DBNull ENT. Convert.ToString turns
             ' DBNull into an empty string, so null text columns come out as "".
             objlist.Add(New BLS_BillDetail() With {
                 .ENT = Convert.ToInt32(row(4)),
                 .YR = Convert.ToString(row(5)),
-                    .COP = Convert.ToString(row(6).ToString.Trim),
-                .FRM = Convert.ToString(row(7).ToString.Trim),
+                    .COP = row(6).ToString.Trim,
+                .FRM = row(7).ToString.Trim,
                 .ACD = Convert.ToString(row(2)),
                 .DT = Format(row(8), "yyyy-MM-dd"),
-                .BLL = Convert.ToString(row(9).ToString.Trim),
+                .BLL = row(9).ToString.Trim,
                 .TPS = Convert.ToString(row(10)),
                             .TQ = Convert.ToString(row(11)),
                             .TAA = Convert.ToString(row(12)),
@@ -76,7 +76,7 @@ Partial Public Class FormSync
             ' copy carries all of its rows from the whole table.
             If Not table.Rows(i)("PARTY") = CategoryID Then
                 Dim BillsAdd As New BLS With {
-                                    .PARTY = Convert.ToString(table.Rows(i)("PARTY").ToString.Trim),
+                                    .PARTY = table.Rows(i)("PARTY").ToString.Trim,
                                 .billDetails = BLS_GetBilllists(table.Rows(i)("PARTY"), table)
                              }
                 CategoryID = table.Rows(i)("PARTY")
@@ -105,8 +105,8 @@ Partial Public Class FormSync
                             .RET = Convert.ToString(row(7)),
                             .MTS = Convert.ToString(row(8)),
                             .CUT = Convert.ToString(row(9)),
-                            .PCS = Convert.ToString(row(10).ToString.Trim),
-                            .FLD = Convert.ToString(row(11).ToString),
+                            .PCS = row(10).ToString.Trim,
+                            .FLD = row(11).ToString,
                             .HSN = Convert.ToString(row(12)),
                             .NMT = Convert.ToString(row(13)),
                             .AMT = Convert.ToString(row(14))
@@ -124,11 +124,11 @@ Partial Public Class FormSync
             Dim bill As String = table.Rows(i)("ENT") & "|" & table.Rows(i)("TRC") & "|" & table.Rows(i)("COP")
             If Not bill = CategoryID Then
                 Dim BillsAdd As New PDET With {
-                                    .ENT = Convert.ToString(table.Rows(i)("ENT").ToString.Trim),
-                                .COP = Convert.ToString(table.Rows(i)("COP").ToString.Trim).ToString.Trim,
-                                .BLL = Convert.ToString(table.Rows(i)("BLL").ToString.Trim),
-                                .YR = Convert.ToString(table.Rows(i)("YR").ToString.Trim),
-                                .TRC = Convert.ToString(table.Rows(i)("TRC").ToString.Trim),
+                                    .ENT = table.Rows(i)("ENT").ToString.Trim,
+                                .COP = table.Rows(i)("COP").ToString.Trim,
+                                .BLL = table.Rows(i)("BLL").ToString.Trim,
+                                .YR = table.Rows(i)("YR").ToString.Trim,
+                                .TRC = table.Rows(i)("TRC").ToString.Trim,
                                 .billDetails = PDET_GetBilllists(table.Rows(i)("ENT"), table.Rows(i)("COP"), table.Rows(i)("TRC"), table)
                              }
                 CategoryID = bill
@@ -146,16 +146,16 @@ Partial Public Class FormSync
     ''' </summary>
     Function PBLS_GetBilllists(PARTY As String, dt As DataTable) As List(Of PBLS_BillDetail)
         Dim objlist = New List(Of PBLS_BillDetail)
-        Dim foundRows() = dt.Select("PARTY = '" & PARTY.ToString().Replace("'", "''") & "'")
+        Dim foundRows() = dt.Select("PARTY = '" & PARTY.Replace("'", "''") & "'")
         For Each row In foundRows
             objlist.Add(New PBLS_BillDetail() With {
                              .ENT = Convert.ToInt32(row(2)),
                              .YR = Convert.ToString(row(3)),
-                                .COP = Convert.ToString(row(4).ToString.Trim),
-                             .FRM = Convert.ToString(row(5).ToString.Trim),
+                                .COP = row(4).ToString.Trim,
+                             .FRM = row(5).ToString.Trim,
                              .ACD = Convert.ToString(row(0)),
                              .DT = Format(row(6), "yyyy-MM-dd"),
-                             .BLL = Convert.ToString(row(7).ToString.Trim),
+                             .BLL = row(7).ToString.Trim,
                              .TPS = Convert.ToString(row(8)),
                              .TQ = Convert.ToString(row(9)),
                              .TAA = Convert.ToString(row(10)),
@@ -194,7 +194,7 @@ Partial Public Class FormSync
         For i As Integer = 0 To table.Rows.Count - 1 Step 1
             If Not table.Rows(i)("PARTY") = CategoryID Then
                 Dim BillsAdd As New PBLS With {
-                                    .PARTY = Convert.ToString(table.Rows(i)("PARTY").ToString.Trim),
+                                    .PARTY = table.Rows(i)("PARTY").ToString.Trim,
                                 .billDetails = PBLS_GetBilllists(table.Rows(i)("PARTY"), table)
                              }
                 CategoryID = table.Rows(i)("PARTY")
@@ -212,16 +212,16 @@ Partial Public Class FormSync
     ''' </summary>
     Function PYEN_GetBilllists(PARTY As String, dt As DataTable) As List(Of PYENT_BillDetail)
         Dim objlist = New List(Of PYENT_BillDetail)
-        Dim foundRows() = dt.Select("PARTY = '" & PARTY.ToString().Replace("'", "''") & "'")
+        Dim foundRows() = dt.Select("PARTY = '" & PARTY.Replace("'", "''") & "'")
         For Each row In foundRows
             objlist.Add(New PYENT_BillDetail() With {
                                         .ENT = Convert.ToInt32(row(0)),
                                         .YR = Convert.ToString(row(1)),
-                                        .COP = Convert.ToString(row(5).ToString.Trim),
-                                        .BK = Convert.ToString(row(3).ToString.Trim),
+                                        .COP = row(5).ToString.Trim,
+                                        .BK = row(3).ToString.Trim,
                                         .BRK = Convert.ToString(row(4)),
                                         .DT = Format(row(6), "yyyy-MM-dd"),
-                                        .BLL = Convert.ToString(row(7).ToString.Trim),
+                                        .BLL = row(7).ToString.Trim,
                                          .TYP = Convert.ToString(row(8)),
                     .CQR = Convert.ToString(row(9)),
                     .AMT = Convert.ToString(row(10)),
@@ -242,7 +242,7 @@ Partial Public Class FormSync
         For i As Integer = 0 To table.Rows.Count - 1 Step 1
             If Not table.Rows(i)("PARTY") = CategoryID Then
                 Dim BillsAdd As New PYENT With {
-                                    .PARTY = Convert.ToString(table.Rows(i)("PARTY").ToString.Trim),
+                                    .PARTY = table.Rows(i)("PARTY").ToString.Trim,
                                 .billDetails = PYEN_GetBilllists(table.Rows(i)("PARTY"), table)
                              }
                 CategoryID = table.Rows(i)("PARTY")
@@ -259,16 +259,16 @@ Partial Public Class FormSync
     ''' </summary>
     Function SLOD_GetBilllists(PARTY As String, ENT_NO As Integer, CO_PATH As String, dt As DataTable) As List(Of SLOD_BillDetail)
         Dim objlist = New List(Of SLOD_BillDetail)
-        Dim foundRows() = dt.Select("PRTY = '" & PARTY.ToString().Replace("'", "''") & "' AND ENT = '" & ENT_NO.ToString() & "' AND COP = '" & Replace(CO_PATH, "'", "''") & "'")
+        Dim foundRows() = dt.Select("PRTY = '" & PARTY.Replace("'", "''") & "' AND ENT = '" & ENT_NO.ToString() & "' AND COP = '" & Replace(CO_PATH, "'", "''") & "'")
         For Each row In foundRows
             objlist.Add(New SLOD_BillDetail() With {
             .SR = Convert.ToInt32(row(3)),
             .IT = Convert.ToString(row(4)),
-            .ITD1 = Convert.ToString(row(8).ToString.Trim),
-            .ITD2 = Convert.ToString(row(9).ToString.Trim),
+            .ITD1 = row(8).ToString.Trim,
+            .ITD2 = row(9).ToString.Trim,
             .PCS = Convert.ToString(row(10)),
             .QTY = Convert.ToString(row(11)),
-            .RATE = Convert.ToString(row(12).ToString.Trim),
+            .RATE = row(12).ToString.Trim,
             .ITAMT = Convert.ToString(row(13)),
             .STCP = Convert.ToString(row(14)),
             .BPCS = Convert.ToString(row(15)),
@@ -286,12 +286,12 @@ Partial Public Class FormSync
             ' order, with that order's detail rows.
             Dim order As String = table.Rows(i)("PRTY") & "|" & table.Rows(i)("ENT") & "|" & table.Rows(i)("COP")
             If Not order = CategoryID Then
-                Dim salesAdd As New SLOD With {.ENT = Convert.ToString(table.Rows(i)("ENT").ToString.Trim),
-                                    .COP = Convert.ToString(table.Rows(i)("COP").ToString.Trim),
+                Dim salesAdd As New SLOD With {.ENT = table.Rows(i)("ENT").ToString.Trim,
+                                    .COP = table.Rows(i)("COP").ToString.Trim,
                                     .DT = If(IsDBNull(table.Rows(i)("DT")), "", Format(table.Rows(i)("DT"), "dd/MM/yyyy")),
-                                    .BLL = Convert.ToString(table.Rows(i)("BLL").ToString.Trim),
-                                    .PRTY = Convert.ToString(table.Rows(i)("PRTY").ToString.Trim),
-                                    .BRK = Convert.ToString(table.Rows(i)("BRK").ToString.Trim),
+                                    .BLL = table.Rows(i)("BLL").ToString.Trim,
+                                    .PRTY = table.Rows(i)("PRTY").ToString.Trim,
+                                    .BRK = table.Rows(i)("BRK").ToString.Trim,
                                 .billDetails = SLOD_GetBilllists(table.Rows(i)("PRTY"), table.Rows(i)("ENT"), table.Rows(i)("COP"), table)
                              }
                 CategoryID = order
@@ -309,36 +309,36 @@ Partial Public Class FormSync
     ''' </summary>
     Function SLFN_GetBilllists(PARTY As String, dt As DataTable) As List(Of IT_Detail)
         Dim objlist = New List(Of IT_Detail)
-        Dim foundRows() = dt.Select("ITEM_NAME = '" & PARTY.ToString().Replace("'", "''") & "'")
+        Dim foundRows() = dt.Select("ITEM_NAME = '" & PARTY.Replace("'", "''") & "'")
         For Each row In foundRows
             objlist.Add(New IT_Detail() With {
             .FRM = Convert.ToInt32(row(0)),
             .COP = Convert.ToString(row(1)),
             .ITC = Convert.ToString(row(2)),
-            .OPQ = Convert.ToString(row(4).ToString.Trim),
+            .OPQ = row(4).ToString.Trim,
             .RFQ = Convert.ToString(row(5)),
             .PRQ = Convert.ToString(row(6)),
-            .PUQ = Convert.ToString(row(7).ToString.Trim),
+            .PUQ = row(7).ToString.Trim,
             .SLQ = Convert.ToString(row(8)),
             .SLRQ = Convert.ToString(row(9)),
             .PURQ = Convert.ToString(row(10)),
             .JISQ = Convert.ToString(row(11)),
             .JREQ = Convert.ToString(row(12)),
             .CLQ = Convert.ToString(row(13)),
-            .OPP = Convert.ToString(row(14).ToString.Trim),
+            .OPP = row(14).ToString.Trim,
             .RFP = Convert.ToString(row(15)),
             .PRP = Convert.ToString(row(16)),
-            .PUP = Convert.ToString(row(17).ToString.Trim),
+            .PUP = row(17).ToString.Trim,
             .SLP = Convert.ToString(row(18)),
             .SLRP = Convert.ToString(row(19)),
             .PURP = Convert.ToString(row(20)),
             .JISP = Convert.ToString(row(21)),
             .JREP = Convert.ToString(row(22)),
             .CLP = Convert.ToString(row(23)),
-            .OPK = Convert.ToString(row(24).ToString.Trim),
+            .OPK = row(24).ToString.Trim,
             .RFK = Convert.ToString(row(25)),
             .PRK = Convert.ToString(row(26)),
-            .PUK = Convert.ToString(row(27).ToString.Trim),
+            .PUK = row(27).ToString.Trim,
             .SLK = Convert.ToString(row(28)),
             .SLRK = Convert.ToString(row(29)),
             .PURK = Convert.ToString(row(30)),
@@ -358,7 +358,7 @@ Partial Public Class FormSync
             ' table.
             If Not table.Rows(i)("ITEM_NAME") = CategoryID Then
                 Dim fiAdd As New Stock_finish With {
-                                    .ITEM = Convert.ToString(table.Rows(i)("ITEM_NAME").ToString.Trim),
+                                    .ITEM = table.Rows(i)("ITEM_NAME").ToString.Trim,
                                 .billDetails = SLFN_GetBilllists(table.Rows(i)("ITEM_NAME"), table)
             }
                 CategoryID = table.Rows(i)("ITEM_NAME")

@@ -273,8 +273,8 @@ Partial Public Class FormSync
             ' Only COD and COP are trimmed, which removes padding from these two key columns. A
             ' DBNull value in any column becomes an empty string, because DBNull converts to
             ' String.Empty.
-            Obj.COD = Convert.ToString(table.Rows(i)("COD").ToString.Trim)
-            Obj.COP = Convert.ToString(table.Rows(i)("COP").ToString.Trim)
+            Obj.COD = table.Rows(i)("COD").ToString.Trim
+            Obj.COP = table.Rows(i)("COP").ToString.Trim
             Obj.YR = Convert.ToString(table.Rows(i)("YR"))
             Obj.FRM = Convert.ToString(table.Rows(i)("FRM"))
             Obj.NAME = Convert.ToString(table.Rows(i)("NAME"))
@@ -353,14 +353,14 @@ Partial Public Class FormSync
 
             ' YR and COP are trimmed, while the other fields are copied as they are. DBNull values
             ' become empty strings.
-            Obj.YR = Convert.ToString(table.Rows(i)("YR").ToString.Trim)
+            Obj.YR = table.Rows(i)("YR").ToString.Trim
             ' The aliases are lower-case "value" and "partyname" while these lookups use upper
             ' case; DataTable column lookup falls back to a case-insensitive match, so both
             ' resolve.
             Obj.value = Convert.ToString(table.Rows(i)("VALUE"))
             Obj.partyname = Convert.ToString(table.Rows(i)("PARTYNAME"))
             Obj.CT = Convert.ToString(table.Rows(i)("CT"))
-            Obj.COP = Convert.ToString(table.Rows(i)("COP").ToString.Trim)
+            Obj.COP = table.Rows(i)("COP").ToString.Trim
             Obj.B_NAME = Convert.ToString(table.Rows(i)("B_NAME"))
             ' The query aliases GRAC_CODE as ATP, so the ATP column fills the GRAC_CODE property.
             Obj.GRAC_CODE = Convert.ToString(table.Rows(i)("ATP"))

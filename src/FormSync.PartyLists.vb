@@ -15,7 +15,7 @@ Partial Public Class FormSync
 
         ' Single quotes are doubled so that a party name with an apostrophe stays inside the
         ' filter literal.
-        Dim foundRows = dt.[Select]("PARTY = '" & PARTY.ToString.Replace("'", "''") & "'")
+        Dim foundRows = dt.Select("PARTY = '" & PARTY.Replace("'", "''") & "'")
         For Each row As DataRow In foundRows
             ' Columns are read by position, so the source query must keep this exact column order.
             ' A shifted column lands in the wrong field without any error.
@@ -25,7 +25,7 @@ Partial Public Class FormSync
                 .IT = Convert.ToString(row(5)),
                 .DT = Format(row(6), "yyyy-MM-dd"),
                 .IP = Convert.ToString(row(7)),
-                .COP = Convert.ToString(row(8).ToString.Trim),
+                .COP = row(8).ToString.Trim,
                 .YR = Convert.ToString(row(9)),
                 .IQ = Convert.ToString(row(10)),
                 .SR = Convert.ToString(row(11)),
@@ -58,7 +58,7 @@ Partial Public Class FormSync
                 ' Select still matches the stored text. The cell is converted implicitly to the
                 ' String parameter, so a DBNull PARTY fails here.
                 Dim _JobWorkListView As JOBWORK = New JOBWORK With {
-                .PARTY = Convert.ToString(table.Rows(i)("PARTY").ToString.Trim),
+                .PARTY = table.Rows(i)("PARTY").ToString.Trim,
                 .billDetails = J_GetBilllists(table.Rows(i)("PARTY"), table)
                }
 
@@ -77,7 +77,7 @@ Partial Public Class FormSync
     Public Function M_GetBilllists(ByVal PARTY As String, ByVal dt As DataTable) As List(Of MILL_BillDetail)
         Dim billDetails As List(Of MILL_BillDetail) = New List(Of MILL_BillDetail)
 
-        Dim foundRows = dt.[Select]("MLN = '" & PARTY.ToString.Replace("'", "''") & "'")
+        Dim foundRows = dt.Select("MLN = '" & PARTY.Replace("'", "''") & "'")
         For Each row As DataRow In foundRows
             ' R1, R2, MS, TR and LR come from the leading columns 1 to 5. Column 9 is never read.
             billDetails.Add(New MILL_BillDetail With {
@@ -86,12 +86,12 @@ Partial Public Class FormSync
                 .LT = Convert.ToString(row(10)),
                 .IT = Convert.ToString(row(11)),
                 .DT = Format(row(12), "yyyy-MM-dd"),
-                .PP = Convert.ToString(row(13).ToString.Trim),
-                .FRM = Convert.ToString(row(14).ToString.Trim),
+                .PP = row(13).ToString.Trim,
+                .FRM = row(14).ToString.Trim,
                 .PBN = Convert.ToString(row(15)),
                 .IP = Convert.ToString(row(16)),
                 .IQ = Convert.ToString(row(17)),
-                .COP = Convert.ToString(row(18).ToString.Trim),
+                .COP = row(18).ToString.Trim,
                 .YR = Convert.ToString(row(19)),
                 .SR = Convert.ToString(row(20)),
                 .RP = Convert.ToString(row(21)),
@@ -118,7 +118,7 @@ Partial Public Class FormSync
             ' of one mill must be consecutive.
             If Not table.Rows(i)("MLN") = mill_lname Then
                 Dim _millView As Mill = New Mill With {
-                .MLN = Convert.ToString(table.Rows(i)("MLN").ToString.Trim),
+                .MLN = table.Rows(i)("MLN").ToString.Trim,
                 .billDetails = M_GetBilllists(table.Rows(i)("MLN"), table)
                }
 
@@ -134,7 +134,7 @@ Partial Public Class FormSync
 
         Dim billDetails As List(Of Outstanding_BillDetail) = New List(Of Outstanding_BillDetail)
 
-        Dim foundRows = dt.[Select]("PARTY = '" & PARTY.ToString.Replace("'", "''") & "'")
+        Dim foundRows = dt.Select("PARTY = '" & PARTY.Replace("'", "''") & "'")
         For Each row As DataRow In foundRows
             ' IDE throws on DBNull or non-numeric text. The remaining fields fall back to an empty
             ' string on DBNull.
@@ -143,8 +143,8 @@ Partial Public Class FormSync
                 .DT = Format(row(5), "yyyy-MM-dd"),
                 .BCD = Convert.ToString(row(6)),
                 .BLL = Convert.ToString(row(7)),
-                .FRM = Convert.ToString(row(8).ToString.Trim),
-                .BAMT = Convert.ToString(row(9).ToString.Trim),
+                .FRM = row(8).ToString.Trim,
+                .BAMT = row(9).ToString.Trim,
                 .TADJ = Convert.ToString(row(10)),
                 .GRA = Convert.ToString(row(11)),
                 .TDC = Convert.ToString(row(1)),
@@ -153,7 +153,7 @@ Partial Public Class FormSync
                 .BK = Convert.ToString(row(15)),
                 .YR = Convert.ToString(row(16)),
                 .OC = Convert.ToString(row(17)),
-                .COP = Convert.ToString(row(18).ToString.Trim),
+                .COP = row(18).ToString.Trim,
                 .TRC = Convert.ToString(row(2)),
                 .UA = Convert.ToString(row(19)),
                 ._ON = Convert.ToString(row(0)),
@@ -171,7 +171,7 @@ Partial Public Class FormSync
             ' complete bill list.
             If Not table.Rows(i)("PARTY") = OUTSTANDING_PARTY Then
                 Dim _O_ListView As Outstanding = New Outstanding With {
-                .PARTY = Convert.ToString(table.Rows(i)("PARTY").ToString.Trim),
+                .PARTY = table.Rows(i)("PARTY").ToString.Trim,
                 .billDetails = O_GetBilllists(table.Rows(i)("PARTY"), table)
                }
 
@@ -188,7 +188,7 @@ Partial Public Class FormSync
         Dim billDetails As List(Of PU_Outstanding_BillDetail) = New List(Of PU_Outstanding_BillDetail)
 
         ' Both values are escaped, and a row must match both party and TN to be included.
-        Dim foundRows = dt.[Select]("PARTY = '" & PARTY.ToString.Replace("'", "''") & "' AND TN = '" & TYPE.Replace("'", "''") & "'")
+        Dim foundRows = dt.Select("PARTY = '" & PARTY.Replace("'", "''") & "' AND TN = '" & TYPE.Replace("'", "''") & "'")
         For Each row As DataRow In foundRows
             billDetails.Add(New PU_Outstanding_BillDetail With {
                 .IDE = Convert.ToInt32(row(4)),
@@ -196,8 +196,8 @@ Partial Public Class FormSync
                 .DT = Format(row(5), "yyyy-MM-dd"),
                 .BCD = Convert.ToString(row(6)),
                 .BLL = Convert.ToString(row(7)),
-                .FRM = Convert.ToString(row(8).ToString.Trim),
-                .BAMT = Convert.ToString(row(9).ToString.Trim),
+                .FRM = row(8).ToString.Trim,
+                .BAMT = row(9).ToString.Trim,
                 .TADJ = Convert.ToString(row(10)),
                 .GRA = Convert.ToString(row(11)),
                 .TDC = Convert.ToString(row(1)),
@@ -206,7 +206,7 @@ Partial Public Class FormSync
                 .BK = Convert.ToString(row(15)),
                 .YR = Convert.ToString(row(16)),
                 .OC = Convert.ToString(row(17)),
-                .COP = Convert.ToString(row(18).ToString.Trim),
+                .COP = row(18).ToString.Trim,
                 .TRC = Convert.ToString(row(2)),
                 .UA = Convert.ToString(row(19))
         })
@@ -220,7 +220,7 @@ Partial Public Class FormSync
             Dim partyName = CStr(table.Rows(i)("PARTY"))
             Dim billType = CStr(table.Rows(i)("TN"))
             Dim _O_ListView As Pu_Outstanding = New Pu_Outstanding With {
-            .PARTY = Convert.ToString(table.Rows(i)("PARTY").ToString.Trim),
+            .PARTY = table.Rows(i)("PARTY").ToString.Trim,
             .billDetails = Pu_O_GetBilllists(partyName, billType, table)
            }
 
@@ -238,16 +238,16 @@ Partial Public Class FormSync
     Public Function Ledger_GetBilllists(ByVal PARTY As String, ByVal dt As DataTable) As List(Of LEDGER_BillDetail)
         Dim billDetails As List(Of LEDGER_BillDetail) = New List(Of LEDGER_BillDetail)
 
-        Dim foundRows = dt.[Select]("PARTY = '" & PARTY.ToString.Replace("'", "''") & "'")
+        Dim foundRows = dt.Select("PARTY = '" & PARTY.Replace("'", "''") & "'")
         For Each row As DataRow In foundRows
             billDetails.Add(New LEDGER_BillDetail With {
                 .ENT = Convert.ToInt32(row(2)),
                 .YR = Convert.ToInt32(row(3)),
-                .COP = Convert.ToString(row(4).ToString.Trim),
-                .FRM = Convert.ToString(row(5).ToString.Trim),
+                .COP = row(4).ToString.Trim,
+                .FRM = row(5).ToString.Trim,
                 .RFN = Convert.ToString(row(6)),
                 .BLL = Convert.ToString(row(7)),
-                .RMK1 = Convert.ToString(row(8).ToString.Trim),
+                .RMK1 = row(8).ToString.Trim,
                 .DRA = Convert.ToString(row(9)),
                 .CRA = Convert.ToString(row(10)),
                 .PD = Convert.ToString(row(11)),
@@ -268,7 +268,7 @@ Partial Public Class FormSync
             ' ledger entry.
             If Not table.Rows(i)("PARTY") = L_PARTY Then
                 Dim _LedgerView As LEDGER = New LEDGER With {
-                .PARTY = Convert.ToString(table.Rows(i)("PARTY").ToString.Trim),
+                .PARTY = table.Rows(i)("PARTY").ToString.Trim,
                 .billDetails = Ledger_GetBilllists(table.Rows(i)("PARTY"), table)
                 }
 
@@ -284,16 +284,16 @@ Partial Public Class FormSync
         Dim billDetails As List(Of ITLEDGER_BillDetail) = New List(Of ITLEDGER_BillDetail)
 
         ' Single quotes are doubled so that item names with apostrophes still form a valid filter.
-        Dim foundRows = dt.[Select]("IT = '" & IT.ToString.Replace("'", "''") & "'")
+        Dim foundRows = dt.Select("IT = '" & IT.Replace("'", "''") & "'")
         For Each row As DataRow In foundRows
             ' ACD, ENT, YR and ITC are Int32 and throw on DBNull. Column 10 is skipped.
             billDetails.Add(New ITLEDGER_BillDetail With {
                 .ACD = Convert.ToInt32(row(0)),
-                .PARTY = Convert.ToString(row(1).ToString.Trim),
+                .PARTY = row(1).ToString.Trim,
                 .ENT = Convert.ToInt32(row(2)),
                 .YR = Convert.ToInt32(row(3)),
-                .COP = Convert.ToString(row(4).ToString.Trim),
-                .RFN = Convert.ToString(row(5).ToString.Trim),
+                .COP = row(4).ToString.Trim,
+                .RFN = row(5).ToString.Trim,
                 .BLL = Convert.ToString(row(6)),
                 .DT = Format(row(7), "yyyy-MM-dd"),
                 .ITC = Convert.ToInt32(row(8)),
@@ -323,7 +323,7 @@ Partial Public Class FormSync
             ' list.
             If Not table.Rows(i)("IT") = L_IT Then
                 Dim _ITLEDGERView As ITLEDGER = New ITLEDGER With {
-                .IT = Convert.ToString(table.Rows(i)("IT").ToString.Trim),
+                .IT = table.Rows(i)("IT").ToString.Trim,
                 .billDetails = ITLedger_GetBilllists(table.Rows(i)("IT"), table)
                }
 
@@ -344,7 +344,7 @@ Partial Public Class FormSync
 
         ' ENT_NO is an Integer, so its text cannot contain a quote and needs no escaping. All
         ' three keys must match.
-        Dim foundRows = dt.[Select]("ENT = '" & ENT_NO.ToString & "' AND TRC = '" & TR_CODE.Replace("'", "''") & "' AND COP = '" & CO_PATH.Replace("'", "''") & "'")
+        Dim foundRows = dt.Select("ENT = '" & ENT_NO.ToString & "' AND TRC = '" & TR_CODE.Replace("'", "''") & "' AND COP = '" & CO_PATH.Replace("'", "''") & "'")
         For Each row As DataRow In foundRows
             billDetails.Add(New Det_BillDetail With {
                 .SR = Convert.ToInt32(row(4)),
@@ -353,7 +353,7 @@ Partial Public Class FormSync
                 .RET = Convert.ToString(row(7)),
                 .MTS = Convert.ToString(row(8)),
                 .CUT = Convert.ToString(row(9)),
-                .PCS = Convert.ToString(row(13).ToString.Trim),
+                .PCS = row(13).ToString.Trim,
                 .FLD = Convert.ToString(row(14)),
                 .HSN = Convert.ToString(row(15)),
                 .NMT = Convert.ToString(row(16)),
@@ -381,11 +381,11 @@ Partial Public Class FormSync
                 ' indexes. ENT is converted implicitly to the Integer parameter, so an empty or
                 ' non-numeric ENT throws.
                 Dim _DetView As Det = New Det With {
-                    .ENT = Convert.ToString(table.Rows(i)("ENT").ToString.Trim),
-                    .COP = Convert.ToString(table.Rows(i)("COP").ToString.Trim),
-                    .BLL = Convert.ToString(table.Rows(i)("BILL").ToString.Trim),
-                    .YR = Convert.ToString(table.Rows(i)("YR").ToString.Trim),
-                    .TRC = Convert.ToString(table.Rows(i)("TRC").ToString.Trim),
+                    .ENT = table.Rows(i)("ENT").ToString.Trim,
+                    .COP = table.Rows(i)("COP").ToString.Trim,
+                    .BLL = table.Rows(i)("BILL").ToString.Trim,
+                    .YR = table.Rows(i)("YR").ToString.Trim,
+                    .TRC = table.Rows(i)("TRC").ToString.Trim,
                     .billDetails = DET_GetBilllists(table.Rows(i)("ENT"), table.Rows(i)("COP"), table.Rows(i)("TRC"), table)
                 }
                 Det_List_ENT = table.Rows(i)("ENT")

@@ -142,19 +142,19 @@ Partial Public Class FormSync
             ' The key is CO_PATH and ENT_NO joined with no separator, so "AB" and "12" give
             ' "AB12".
             rowdetail.IDE = Convert.ToString(table.Rows(i)("CO_PATH").ToString.Trim + table.Rows(i)("ENT_NO").ToString.Trim)
-            rowdetail.COP = Convert.ToString(table.Rows(i)("CO_PATH").ToString.Trim)
-            rowdetail.ENT = Convert.ToString(table.Rows(i)("ENT_NO").ToString.Trim)
-            rowdetail.BCD = Convert.ToString(table.Rows(i)("BROKER").ToString.Trim)
-            rowdetail.BUY = Convert.ToString(table.Rows(i)("PARTY").ToString.Trim)
-            rowdetail.DL = Convert.ToString(table.Rows(i)("DELIVERY").ToString.Trim)
+            rowdetail.COP = table.Rows(i)("CO_PATH").ToString.Trim
+            rowdetail.ENT = table.Rows(i)("ENT_NO").ToString.Trim
+            rowdetail.BCD = table.Rows(i)("BROKER").ToString.Trim
+            rowdetail.BUY = table.Rows(i)("PARTY").ToString.Trim
+            rowdetail.DL = table.Rows(i)("DELIVERY").ToString.Trim
             ' ToString on a date column uses the current culture, so the text sent for DT changes
             ' with the machine's regional settings.
-            rowdetail.DT = Convert.ToString(table.Rows(i)("ORD_DATE").ToString.Trim)
-            rowdetail.FRM = Convert.ToString(table.Rows(i)("CO_SHORT").ToString.Trim)
+            rowdetail.DT = table.Rows(i)("ORD_DATE").ToString.Trim
+            rowdetail.FRM = table.Rows(i)("CO_SHORT").ToString.Trim
 
-            rowdetail.SUP = Convert.ToString(table.Rows(i)("SUPPLIER").ToString.Trim)
-            rowdetail.[ON] = Convert.ToString(table.Rows(i)("ORD_NO").ToString.Trim)
-            rowdetail.YR = Convert.ToString(table.Rows(i)("FROM_YEAR_INT").ToString.Trim)
+            rowdetail.SUP = table.Rows(i)("SUPPLIER").ToString.Trim
+            rowdetail.[ON] = table.Rows(i)("ORD_NO").ToString.Trim
+            rowdetail.YR = table.Rows(i)("FROM_YEAR_INT").ToString.Trim
 
             rowdetail.billDetails = AGCYORDSTAT_GetBilllists(i, table)
             JSONString.Add(rowdetail)
@@ -238,10 +238,10 @@ Partial Public Class FormSync
             ' order status key. Consumers that match keys across reports must follow each report's
             ' own order.
             rowdetail.IDE = Convert.ToString(table.Rows(i)("ENT_NO").ToString.Trim + table.Rows(i)("CO_PATH").ToString.Trim + table.Rows(i)("TR_CODE").ToString.Trim)
-            rowdetail.COP = Convert.ToString(table.Rows(i)("CO_PATH").ToString.Trim)
-            rowdetail.ENT = Convert.ToString(table.Rows(i)("ENT_NO").ToString.Trim)
-            rowdetail.CM = Convert.ToString(table.Rows(i)("COMMI_AMT").ToString.Trim)
-            rowdetail.SRNO = Convert.ToString(table.Rows(i)("SRAL_NO").ToString.Trim)
+            rowdetail.COP = table.Rows(i)("CO_PATH").ToString.Trim
+            rowdetail.ENT = table.Rows(i)("ENT_NO").ToString.Trim
+            rowdetail.CM = table.Rows(i)("COMMI_AMT").ToString.Trim
+            rowdetail.SRNO = table.Rows(i)("SRAL_NO").ToString.Trim
             rowdetail.billDetails = AGCYBILLREC_GetBilllists(i, table)
             JSONString.Add(rowdetail)
         Next
@@ -317,10 +317,10 @@ Partial Public Class FormSync
             ' Same ENT_NO + CO_PATH + TR_CODE order as the bill receipt key, so for the same entry
             ' the two reports produce equal strings.
             rowdetail.IDE = Convert.ToString(table.Rows(i)("ENT_NO").ToString.Trim + table.Rows(i)("CO_PATH").ToString.Trim + table.Rows(i)("TR_CODE").ToString.Trim)
-            rowdetail.COP = Convert.ToString(table.Rows(i)("CO_PATH").ToString.Trim)
-            rowdetail.ENT = Convert.ToString(table.Rows(i)("ENT_NO").ToString.Trim)
-            rowdetail.TRC = Convert.ToString(table.Rows(i)("TR_CODE").ToString.Trim)
-            rowdetail.YR = Convert.ToString(table.Rows(i)("FROM_YEAR").ToString.Trim)
+            rowdetail.COP = table.Rows(i)("CO_PATH").ToString.Trim
+            rowdetail.ENT = table.Rows(i)("ENT_NO").ToString.Trim
+            rowdetail.TRC = table.Rows(i)("TR_CODE").ToString.Trim
+            rowdetail.YR = table.Rows(i)("FROM_YEAR").ToString.Trim
             rowdetail.billDetails = AGCYDET_GetBilllists(i, table)
             JSONString.Add(rowdetail)
         Next
@@ -418,7 +418,7 @@ Partial Public Class FormSync
         For i As Integer = 0 To table.Rows.Count - 1
             Dim rowdetail As New EVRARO_AG_OUTSTANDING
 
-            rowdetail.PARTY = Convert.ToString(table.Rows(i)("BUYER").ToString.Trim)
+            rowdetail.PARTY = table.Rows(i)("BUYER").ToString.Trim
             rowdetail.billDetails = AGCYOUTSTANDING_GetBilllists(i, table)
             JSONString.Add(rowdetail)
         Next
@@ -498,7 +498,7 @@ Partial Public Class FormSync
         For i As Integer = 0 To table.Rows.Count - 1
             Dim rowdetail As New EVRARO_AG_LEDGER
 
-            rowdetail.PARTY = Convert.ToString(table.Rows(i)("AC_NAME").ToString.Trim)
+            rowdetail.PARTY = table.Rows(i)("AC_NAME").ToString.Trim
             rowdetail.billDetails = AGCYLEDGER_GetBilllists(i, table)
             JSONString.Add(rowdetail)
         Next
